@@ -1,0 +1,144 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> Partial Class frmStatsSelect
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmStatsSelect))
+        Me.GroupBox1 = New System.Windows.Forms.GroupBox()
+        Me.lstStats = New System.Windows.Forms.CheckedListBox()
+        Me.cmdCheckNone = New System.Windows.Forms.Button()
+        Me.cmdCheckAll = New System.Windows.Forms.Button()
+        Me.GroupBoxButtons = New System.Windows.Forms.GroupBox()
+        Me.cmdHelp = New System.Windows.Forms.Button()
+        Me.cmdCancel = New System.Windows.Forms.Button()
+        Me.cmdDone = New System.Windows.Forms.Button()
+        Me.GroupBox1.SuspendLayout()
+        Me.GroupBoxButtons.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'GroupBox1
+        '
+        Me.GroupBox1.Controls.Add(Me.lstStats)
+        Me.GroupBox1.Controls.Add(Me.cmdCheckNone)
+        Me.GroupBox1.Controls.Add(Me.cmdCheckAll)
+        Me.GroupBox1.Location = New System.Drawing.Point(12, 8)
+        Me.GroupBox1.Name = "GroupBox1"
+        Me.GroupBox1.Size = New System.Drawing.Size(354, 367)
+        Me.GroupBox1.TabIndex = 0
+        Me.GroupBox1.TabStop = False
+        Me.GroupBox1.Text = "Available Statistics"
+        '
+        'lstStats
+        '
+        Me.lstStats.CheckOnClick = True
+        Me.lstStats.FormattingEnabled = True
+        Me.lstStats.Location = New System.Drawing.Point(14, 19)
+        Me.lstStats.Name = "lstStats"
+        Me.lstStats.Size = New System.Drawing.Size(326, 304)
+        Me.lstStats.TabIndex = 0
+        '
+        'cmdCheckNone
+        '
+        Me.cmdCheckNone.Location = New System.Drawing.Point(244, 329)
+        Me.cmdCheckNone.Name = "cmdCheckNone"
+        Me.cmdCheckNone.Size = New System.Drawing.Size(96, 28)
+        Me.cmdCheckNone.TabIndex = 2
+        Me.cmdCheckNone.Text = "C&lear"
+        Me.cmdCheckNone.UseVisualStyleBackColor = True
+        '
+        'cmdCheckAll
+        '
+        Me.cmdCheckAll.Location = New System.Drawing.Point(14, 329)
+        Me.cmdCheckAll.Name = "cmdCheckAll"
+        Me.cmdCheckAll.Size = New System.Drawing.Size(96, 28)
+        Me.cmdCheckAll.TabIndex = 1
+        Me.cmdCheckAll.Text = "Check &All"
+        Me.cmdCheckAll.UseVisualStyleBackColor = True
+        '
+        'GroupBoxButtons
+        '
+        Me.GroupBoxButtons.Controls.Add(Me.cmdHelp)
+        Me.GroupBoxButtons.Controls.Add(Me.cmdCancel)
+        Me.GroupBoxButtons.Controls.Add(Me.cmdDone)
+        Me.GroupBoxButtons.Location = New System.Drawing.Point(372, 8)
+        Me.GroupBoxButtons.Name = "GroupBoxButtons"
+        Me.GroupBoxButtons.Size = New System.Drawing.Size(111, 367)
+        Me.GroupBoxButtons.TabIndex = 1
+        Me.GroupBoxButtons.TabStop = False
+        '
+        'cmdHelp
+        '
+        Me.cmdHelp.Location = New System.Drawing.Point(8, 329)
+        Me.cmdHelp.Name = "cmdHelp"
+        Me.cmdHelp.Size = New System.Drawing.Size(96, 28)
+        Me.cmdHelp.TabIndex = 2
+        Me.cmdHelp.Text = "&Help"
+        Me.cmdHelp.UseVisualStyleBackColor = True
+        '
+        'cmdCancel
+        '
+        Me.cmdCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.cmdCancel.Location = New System.Drawing.Point(8, 53)
+        Me.cmdCancel.Name = "cmdCancel"
+        Me.cmdCancel.Size = New System.Drawing.Size(96, 28)
+        Me.cmdCancel.TabIndex = 1
+        Me.cmdCancel.Text = "&Cancel"
+        Me.cmdCancel.UseVisualStyleBackColor = True
+        '
+        'cmdDone
+        '
+        Me.cmdDone.Location = New System.Drawing.Point(8, 19)
+        Me.cmdDone.Name = "cmdDone"
+        Me.cmdDone.Size = New System.Drawing.Size(96, 28)
+        Me.cmdDone.TabIndex = 0
+        Me.cmdDone.Text = "&Finished"
+        Me.cmdDone.UseVisualStyleBackColor = True
+        '
+        'frmStatsSelect
+        '
+        Me.AcceptButton = Me.cmdDone
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.CancelButton = Me.cmdCancel
+        Me.ClientSize = New System.Drawing.Size(496, 385)
+        Me.Controls.Add(Me.GroupBoxButtons)
+        Me.Controls.Add(Me.GroupBox1)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "frmStatsSelect"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
+        Me.Text = "Select Statistics Fields"
+        Me.GroupBox1.ResumeLayout(False)
+        Me.GroupBoxButtons.ResumeLayout(False)
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBoxButtons As System.Windows.Forms.GroupBox
+    Friend WithEvents cmdHelp As System.Windows.Forms.Button
+    Friend WithEvents cmdCancel As System.Windows.Forms.Button
+    Friend WithEvents cmdDone As System.Windows.Forms.Button
+    Friend WithEvents lstStats As System.Windows.Forms.CheckedListBox
+    Friend WithEvents cmdCheckNone As System.Windows.Forms.Button
+    Friend WithEvents cmdCheckAll As System.Windows.Forms.Button
+End Class
