@@ -63,7 +63,7 @@ Public Class frmMain
             ' Written last, so a caller waiting on RequestCompleted finds status and error already
             ' stored.
             SaveRegistrySetting("SEN10L", "RequestCompleted", True)
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oAS)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oAS) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oAS)
             oAS = Nothing
         Catch ex
             ' Errors here are swallowed so the form still closes.

@@ -44,4 +44,14 @@ Namespace My
             End Get
         End Property
     End Class
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute(), _
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()> _
+    Friend Module MySettingsProperty
+
+        Friend ReadOnly Property Settings() As Global.SEN10Lx64Wrapper.My.MySettings
+            Get
+                Return Global.SEN10Lx64Wrapper.My.MySettings.Default
+            End Get
+        End Property
+    End Module
 End Namespace

@@ -1,0 +1,18 @@
+#!/usr/bin/env bash
+# Builds every part and runs all tests under mono and Xvfb; ends with the line "N passed, N failed".
+set -u
+cd "$(dirname "$0")/.."
+export MONO_IOMAP=all
+dotnet build WelleRia.sln -v quiet -nologo || exit 1
+runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
+passed=0; failed=0
+for dll in artifacts/bin/*.Tests/debug/*.Tests.dll; do
+  xvfb-run -a mono "$runner" "$dll" -noshadow > artifacts/last-test.log 2>&1
+  grep -E "\[FAIL\]|Assert|Expected|Actual|Total:" artifacts/last-test.log
+  total=$(grep -oE "Total: [0-9]+" artifacts/last-test.log | grep -oE "[0-9]+" | tail -1)
+  bad=$(grep -oE "(Errors|Failed): [0-9]+" artifacts/last-test.log | grep -oE "[0-9]+" | awk '{s+=$1} END {print s+0}')
+  [ -n "$total" ] || { total=1; bad=1; echo "no summary from $dll"; }
+  passed=$((passed + total - bad)); failed=$((failed + bad))
+done
+echo "$passed passed, $failed failed"
+[ "$failed" -eq 0 ]
