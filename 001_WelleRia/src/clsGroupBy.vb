@@ -143,7 +143,7 @@ Class clsGroupBy
                     GroupBuffer.Clear()
 
                     For i = 1 To Sec.GroupColumns.nKeys
-                        GroupBuffer.Add(Sec.GroupColumns.ColumnNo(i), Sec.GroupColumns.Key(i), Sec.GroupColumns.KeyValues(i), Sec.GroupColumns.KeyNames(i))
+                        GroupBuffer.Add(Sec.GroupColumns.ColumnNo(i), Sec.GroupColumns.KeyOrders(i), Sec.GroupColumns.KeyValues(i), Sec.GroupColumns.KeyNames(i))
                     Next i
                     r2 = r2 + 1
                     If (r2 <= Sec.Schema.nRows) Then Sec.GroupColumns.LoadKeys(lv2, r2, k1)

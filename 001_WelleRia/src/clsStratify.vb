@@ -97,6 +97,9 @@ Friend Class clsStratify
             BandData(i) = value
         End Set
     End Property
+    Public Function Item(ByVal i As Integer) As clsStratifyBand
+        Return BandData(i)
+    End Function
 
     Function Stratify(Optional ByVal bUI As Boolean = False) As Boolean
 

@@ -180,7 +180,7 @@ Public Class frmBenford
 
     End Sub
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
-        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
     ''' <summary>
@@ -641,7 +641,7 @@ Public Class frmBenford
         oResources.SetCurrentSheet("") ' synch local cache
 
         xlAddinStatus = 3
-        Me.DialogResult = Windows.Forms.DialogResult.OK
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
 
     End Sub

@@ -13,6 +13,10 @@ Friend Class frmBuildCriteria
     'module level variables needed by this dialog and its callback functions
     Public bDone As Boolean 'flags calling procedure when user is ready to continue
     Public CriteriaType As Integer
+    Public Enum EFormulaType
+        eCriteria
+        eFormula
+    End Enum
     Dim Init As Boolean
 
     Public xlFuncs As Object 'array of function names and parameters

@@ -450,7 +450,7 @@ Public Class frmFillCells
         Sheet.Range(xlMakeRange(r, c, r + nR - 1, c + nC - 1)).Value = FillingCells
         ' xFmt keeps the format from the last cell's case. Every cell uses the same Decs, so it
         ' matches all of them.
-        Sheet.Range(xlMakeRange(r, c, r + nR - 1, c + nC - 1)).NumberFormat = xlFormat(xlaNumSize, xFmt)
+        Sheet.Range(xlMakeRange(r, c, r + nR - 1, c + nC - 1)).NumberFormat = xlLocaleFormat(xFmt)
 
         StatusDone()
     End Sub
@@ -604,7 +604,7 @@ Public Class frmFillCells
         On Error Resume Next
 
         Sheet.Range(xlMakeRange(r, c, r + nR - 1, c + nC - 1)).Value = FillingCells
-        Sheet.Range(xlMakeRange(r, c, r + nR - 1, c + nC - 1)).NumberFormat = xlFormat(xlaNumSize, xFmt)
+        Sheet.Range(xlMakeRange(r, c, r + nR - 1, c + nC - 1)).NumberFormat = xlLocaleFormat(xFmt)
 
         StatusDone()
     End Sub

@@ -452,7 +452,7 @@ Public Class frmImportFileAndFolderListings
         End If ' folders only
 
         ' Runs in both modes; in file mode it only drives the recursion.
-        For Each dir In di.GetDirectories()
+        For Each dir As System.IO.DirectoryInfo In di.GetDirectories()
             ' Clear per subfolder so an error from the previous folder does not suppress this
             ' folder's row at the check below.
             Err.Clear()
@@ -585,7 +585,7 @@ Err_:
         ' Subfolders are recursed only if reading this folder's files raised no error.
         If Err.Number = Nothing Then
             ' stats for the folders (and all recursively)
-            For Each dir In di.GetDirectories()
+            For Each dir As System.IO.DirectoryInfo In di.GetDirectories()
                 CountFolderFiles(dir.FullName, mask)   ' recurse
                 ' Counts every folder in the subtree, not just direct children. Example: A holding
                 ' B, with B holding C, gives 2 for A.

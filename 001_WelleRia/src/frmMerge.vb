@@ -396,7 +396,7 @@ sset:
 
             ' Initialization picks up the sheet the merge just wrote.
             If wksSchemaJ.Init("", "", False, True, True) Then
-                summary = summary & aaMsg(1796, "# Rows: ", False) & wksSchemaJ.nRows() & vbLf
+                summary = summary & aaMsg(1796, "# Rows: ", False) & wksSchemaJ.nRows & vbLf
                 With wksSchemaJ
                     summary = summary & "//"
                     .FormatSheet(1, 1, True, summary, True, True, True, True, False)
@@ -419,8 +419,8 @@ sset:
                         ' and 4 Sheet2 columns are copied from columns 6 to 9.
                         FromCol = Join.pKeys.nKeys + Join.pCols.nColumns + 1
                         'the data to copy comes from the joined sheet which is wksSchemaJ.sheet
-                        FromRange = xlMakeRange(1, FromCol, wksSchema.nRows(), FromCol + Join.sCols.nColumns - 1)
-                        ToRange = xlMakeRange(1, InsertColumn, wksSchema.nRows(), InsertColumn + Join.sCols.nColumns - 1)
+                        FromRange = xlMakeRange(1, FromCol, wksSchema.nRows, FromCol + Join.sCols.nColumns - 1)
+                        ToRange = xlMakeRange(1, InsertColumn, wksSchema.nRows, InsertColumn + Join.sCols.nColumns - 1)
                         If wksSchema.InsertBlankColumns(InsertColumn, Join.sCols.nColumns) Then
                             wksSchemaJ.Range(FromRange).Copy(wksSchema.Range(ToRange))
                             For i = 1 To Join.sCols.nColumns

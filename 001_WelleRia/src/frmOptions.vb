@@ -40,7 +40,7 @@ Friend Class frmOptions
             TabControl1.TabPages.RemoveAt(1)
 
             Dim lvlCount As Integer = oLanguage.Languages.Count                     'load languages
-            Dim ActiveLC As String = xlaGetSettingEX("Settings", "Language", "EN")
+            Dim ActiveLC As String = xlaGetSettingEX("Settings", "Language", "EN", False)
             Dim selLanguage As Integer = 0
             ' Languages is 1-based and the combo is 0-based, so entry lvl lands at index lvl - 1.
             ' The part before "=" is compared with the stored Language setting; with no match the
@@ -466,7 +466,7 @@ Friend Class frmOptions
     End Sub
 
     Private Sub cmdEnableAutomation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdEnableAutomation.Click
-        Dim setting As New clsRegisterOfficeCOMAddin("Excel", "WelleRia.AddinModule")
+        Dim setting As New clsRegisterOfficeCOMAddin("Excel", "WelleRia.AddinModule", False)
         setting.EnableAutomationAddin()
         MsgBoxDebugPrint("HKCU\Software\Microsoft\Office\Excel\...\Options updated. Restart Excel for change to take effect.", MsgBoxStyle.Exclamation)
     End Sub

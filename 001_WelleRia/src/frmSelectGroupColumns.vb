@@ -19,7 +19,7 @@ Friend Class frmSelectGroupColumns
 		
 		If modForms.adFormInitialize(Me) = False Then Return False
 		
-		modForms.PositionForm(Me)
+		modForms.PositionForm(Me, 0)
 		oParentForm = oParent
 		oSchema = oSch
 		If oCols Is Nothing Then

@@ -7,6 +7,7 @@ Friend Class frmSelectList
         End If
 
         gSelectedListItem = Me.lstItems.Text
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub
 

@@ -7,7 +7,6 @@ Imports C1.Win.C1FlexGrid
 Partial Public Class frmStratify
     Inherits System.Windows.Forms.Form
 
-    Const SettingsType$ = "Stratify"
 
     Private Sub GridHeader(ByVal rOffset As Integer)
         Dim n As Integer = lstTotals1.SelectedIndex
@@ -104,7 +103,7 @@ IGNOREGRIDEXTENDERROR:
             If (CancelDialog = MsgBoxResult.No) Then Exit Sub
         End If
         ScriptEmitButtonClick("Cancel")
-        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
 

@@ -464,7 +464,7 @@ Module modExcelUtils
 
     End Sub
 
-    Public Sub xlScreenRefresh(ByVal bFlag As Boolean, Optional ByVal bCalculate As Boolean = False, Optional ByVal bRefresh As Boolean = False)
+    Public Sub xlScreenRefresh(Optional ByVal bFlag As Boolean = False, Optional ByVal bCalculate As Boolean = False, Optional ByVal bRefresh As Boolean = False)
         'set screenupdating on/off, 
         '   keep track of the previous state
         '   insert doevents so the screen actually gets refreshed
@@ -1633,7 +1633,7 @@ L0:
         For j = 1 To nCols
             ' Each insert is at the same column, pushing the earlier new column right, so nCols
             ' blank columns end up from Col onward.
-            c = xlMakeColumnRange(Col, , 1)
+            c = xlMakeColumnRange(Col, 1, 1)
             Sheet.Range(c).EntireColumn.Insert(, )
             Sheet.Range(c).Font.Bold = True
         Next

@@ -695,9 +695,9 @@ exit_sub:
         Dim frm As frmSelectList
         SelectList = ""
         On Error Resume Next
-        frm = New frmSelectList()
         gSelectListCaption = Caption
         gSelectListArray = listArray
+        frm = New frmSelectList()
         If frm.ShowDialog() = DialogResult.OK Then
             SelectList = gSelectedListItem
         End If
