@@ -5,6 +5,8 @@ cd "$(dirname "$0")/.."
 export MONO_IOMAP=all
 dotnet build WelleRia.sln -v quiet -nologo || exit 1
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
+# The programs keep their settings in Mono's registry under HOME: the tests get a HOME of their own.
+export HOME="$PWD/artifacts/home"; rm -rf "$HOME"; mkdir -p "$HOME"
 passed=0; failed=0
 for dll in artifacts/bin/*.Tests/debug/*.Tests.dll; do
   xvfb-run -a mono "$runner" "$dll" -noshadow > artifacts/last-test.log 2>&1

@@ -27,54 +27,26 @@ Module Host
             End Select
         Next
 
-        Dim xl As Excel.Application = CreateObject("Excel.Application")
-        For Each book As String In opts("")
-            xl.Workbooks.Open(IO.Path.GetFullPath(book))
-        Next
-        If opts("").Count = 0 Then xl.Workbooks.Add()
-        Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Microsoft\Office\" & xl.Version & "\Excel\Options").Close()
-
-        ' Excel loads a COM add-in: connection, start-up complete, ribbon XML, the ribbon's onLoad.
-        Dim custom As Array = New Object() {}
-        Dim addin As Object = CreateObject("WelleRia.AddinModule")
-        Dim ext As IDTExtensibility2 = addin
-        ext.OnConnection(xl, ext_ConnectMode.ext_cm_AfterStartup, New Microsoft.Office.Core.COMAddIn, custom)
-        ext.OnStartupComplete(custom)
-        Dim ribbon As New XmlDocument
-        Dim ribbonXml As String = CType(addin, IRibbonExtensibility).GetCustomUI("Microsoft.Excel.Workbook")
-        If ribbonXml <> "" Then
-            ribbon.LoadXml(ribbonXml)
-            Dim onLoad As String = ribbon.DocumentElement.GetAttribute("onLoad")
-            If onLoad <> "" Then CallByName(addin, onLoad, CallType.Method, New RibbonUI)
-        Else
-            Console.Error.WriteLine("ExcelHost: the add-in gave no ribbon XML")
-        End If
-
-        If opts.ContainsKey("/select") Then
-            ' Select raises SheetSelectionChange, as in Excel.
-            SheetRange(xl, opts("/select")(0)).Select()
-        End If
+        Dim s As New Session(opts(""))
+        If opts.ContainsKey("/select") Then s.Range(opts("/select")(0)).Select()
         If opts.ContainsKey("/ribbon") Then
             For Each id As String In opts("/ribbon")
-                ClickRibbon(addin, ribbon, id, xl.ActiveWindow)
+                Try
+                    s.ClickRibbon(id)
+                Catch ex As Exception
+                    ' Office reports a callback's error and goes on.
+                    Console.Error.WriteLine("ExcelHost: " & id & ": " & ex.ToString())
+                End Try
             Next
         End If
-        If opts.ContainsKey("/dblclick") Then
-            Dim r As Excel.Range = SheetRange(xl, opts("/dblclick")(0))
-            xl.RaiseSheetBeforeDoubleClick(xl.ActiveSheet, r)
-        End If
-
-        ' A worksheet function is served by a second instance, as for an automation add-in.
-        Dim functions As IDTExtensibility2 = Nothing
+        If opts.ContainsKey("/dblclick") Then s.DoubleClick(opts("/dblclick")(0))
         If opts.ContainsKey("/call") Then
-            functions = CreateObject("WelleRia.AddinModule")
-            functions.OnConnection(xl, ext_ConnectMode.ext_cm_AfterStartup, Nothing, custom)
             Dim fargs As New List(Of Object)
             For Each a As String In opts("/call").GetRange(1, opts("/call").Count - 1)
                 ' As in a formula, a number is passed as a number and anything else as text.
                 fargs.Add(If(IsNumeric(a), CObj(Val(a)), a))
             Next
-            Console.WriteLine(CallByName(functions, opts("/call")(0), CallType.Method, fargs.ToArray()))
+            Console.WriteLine(s.CallFunction(opts("/call")(0), fargs.ToArray()))
         End If
 
         If Application.OpenForms.Count > 0 Then
@@ -83,7 +55,7 @@ Module Host
             Application.Run(loopContext)
         End If
 
-        For Each wb As Excel.Workbook In xl.Workbooks
+        For Each wb As Excel.Workbook In s.Xl.Workbooks
             For Each ws As Excel.Worksheet In wb.Worksheets
                 Console.WriteLine("[" & wb.Name & "]" & ws.Name)
                 PrintValues(ws.UsedRange.Value)
@@ -93,54 +65,7 @@ Module Host
                 wb.SaveAs(IO.Path.Combine(IO.Path.GetFullPath(opts("/save")(0)), If(IO.Path.GetExtension(wb.Name) = "", wb.Name & ".xlsx", wb.Name)))
             End If
         Next
-
-        ext.OnBeginShutdown(custom)
-        If functions IsNot Nothing Then functions.OnDisconnection(ext_DisconnectMode.ext_dm_HostShutdown, custom)
-        ext.OnDisconnection(ext_DisconnectMode.ext_dm_HostShutdown, custom)
-    End Sub
-
-    ''' <summary>
-    ''' The range of "Sheet!A1:C20" in the active workbook, after activating its sheet.
-    ''' </summary>
-    Private Function SheetRange(ByVal xl As Excel.Application, ByVal address As String) As Excel.Range
-        Dim p As Integer = InStrRev(address, "!")
-        Dim ws As Excel.Worksheet = xl.ActiveWorkbook.Worksheets(Mid(address, 1, p - 1).Trim("'"c))
-        ws.Activate()
-        Return ws.Range(Mid(address, p + 1))
-    End Function
-
-    ''' <summary>
-    ''' Clicks the ribbon control with this id, as Office does: its onAction callback gets a control
-    ''' with the id and tag of the XML; a toggle button or check box also gets its new state, the
-    ''' opposite of what its getPressed callback says. A control of a dynamic menu is looked for in
-    ''' the content that the menu's getContent callback gives.
-    ''' </summary>
-    Private Sub ClickRibbon(ByVal addin As Object, ByVal ribbon As XmlDocument, ByVal id As String, ByVal window As Object)
-        Dim el As XmlElement = ribbon.SelectSingleNode("//*[@id='" & id & "']")
-        If el Is Nothing Then
-            For Each menu As XmlElement In ribbon.SelectNodes("//*[local-name()='dynamicMenu']")
-                Dim content As New XmlDocument
-                content.LoadXml(CallByName(addin, menu.GetAttribute("getContent"), CallType.Method, New RibbonControl(menu.GetAttribute("id"), menu.GetAttribute("tag"), window)))
-                el = content.SelectSingleNode("//*[@id='" & id & "']")
-                If el IsNot Nothing Then Exit For
-            Next
-        End If
-        If el Is Nothing Then
-            Console.Error.WriteLine("ExcelHost: the ribbon has no control " & id)
-            Return
-        End If
-        Dim ctrl As New RibbonControl(id, el.GetAttribute("tag"), window)
-        Try
-            If el.LocalName = "toggleButton" OrElse el.LocalName = "checkBox" Then
-                Dim pressed As Boolean = el.GetAttribute("getPressed") <> "" AndAlso CallByName(addin, el.GetAttribute("getPressed"), CallType.Method, ctrl)
-                CallByName(addin, el.GetAttribute("onAction"), CallType.Method, ctrl, Not pressed)
-            Else
-                CallByName(addin, el.GetAttribute("onAction"), CallType.Method, ctrl)
-            End If
-        Catch ex As Exception
-            ' Office reports a callback's error and goes on.
-            Console.Error.WriteLine("ExcelHost: " & id & ": " & ex.ToString())
-        End Try
+        s.Shutdown()
     End Sub
 
     ''' <summary>
@@ -161,3 +86,106 @@ Module Host
     End Sub
 
 End Module
+
+''' <summary>
+''' Excel with the add-in loaded: the application, its workbooks and the add-in's instances.
+''' </summary>
+Public Class Session
+    Public ReadOnly Xl As Excel.Application
+    Public ReadOnly Addin As Object
+    Public ReadOnly Ribbon As New XmlDocument
+    Private functions As IDTExtensibility2
+    Private ReadOnly custom As Array = New Object() {}
+
+    ''' <summary>
+    ''' Creates the application, opens each workbook (the last one active, a new one where none is
+    ''' given) and loads the add-in as Excel loads a COM add-in: connection, start-up complete,
+    ''' ribbon XML, the ribbon's onLoad.
+    ''' </summary>
+    Public Sub New(ByVal books As IEnumerable(Of String))
+        Xl = CreateObject("Excel.Application")
+        For Each book As String In books
+            Xl.Workbooks.Open(IO.Path.GetFullPath(book))
+        Next
+        If Xl.Workbooks.Count = 0 Then Xl.Workbooks.Add()
+        Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Microsoft\Office\" & Xl.Version & "\Excel\Options").Close()
+
+        Addin = CreateObject("WelleRia.AddinModule")
+        Dim ext As IDTExtensibility2 = Addin
+        ext.OnConnection(Xl, ext_ConnectMode.ext_cm_AfterStartup, New Microsoft.Office.Core.COMAddIn, custom)
+        ext.OnStartupComplete(custom)
+        Dim ribbonXml As String = CType(Addin, IRibbonExtensibility).GetCustomUI("Microsoft.Excel.Workbook")
+        If ribbonXml <> "" Then
+            Ribbon.LoadXml(ribbonXml)
+            Dim onLoad As String = Ribbon.DocumentElement.GetAttribute("onLoad")
+            If onLoad <> "" Then CallByName(Addin, onLoad, CallType.Method, New RibbonUI)
+        Else
+            Console.Error.WriteLine("ExcelHost: the add-in gave no ribbon XML")
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The range of "Sheet!A1:C20" in the active workbook, after activating its sheet.
+    ''' </summary>
+    Public Function Range(ByVal address As String) As Excel.Range
+        Dim p As Integer = InStrRev(address, "!")
+        Dim ws As Excel.Worksheet = Xl.ActiveWorkbook.Worksheets(Mid(address, 1, p - 1).Trim("'"c))
+        ws.Activate()
+        Return ws.Range(Mid(address, p + 1))
+    End Function
+
+    ''' <summary>
+    ''' Clicks the ribbon control with this id, as Office does: its onAction callback gets a control
+    ''' with the id and tag of the XML; a toggle button or check box also gets its new state, the
+    ''' opposite of what its getPressed callback says. A control of a dynamic menu is looked for in
+    ''' the content that the menu's getContent callback gives.
+    ''' </summary>
+    Public Sub ClickRibbon(ByVal id As String)
+        Dim window As Object = Xl.ActiveWindow
+        Dim el As XmlElement = Ribbon.SelectSingleNode("//*[@id='" & id & "']")
+        If el Is Nothing Then
+            For Each menu As XmlElement In Ribbon.SelectNodes("//*[local-name()='dynamicMenu']")
+                Dim content As New XmlDocument
+                content.LoadXml(CallByName(Addin, menu.GetAttribute("getContent"), CallType.Method, New RibbonControl(menu.GetAttribute("id"), menu.GetAttribute("tag"), window)))
+                el = content.SelectSingleNode("//*[@id='" & id & "']")
+                If el IsNot Nothing Then Exit For
+            Next
+        End If
+        If el Is Nothing Then
+            Console.Error.WriteLine("ExcelHost: the ribbon has no control " & id)
+            Return
+        End If
+        Dim ctrl As New RibbonControl(id, el.GetAttribute("tag"), window)
+        If el.LocalName = "toggleButton" OrElse el.LocalName = "checkBox" Then
+            Dim pressed As Boolean = el.GetAttribute("getPressed") <> "" AndAlso CallByName(Addin, el.GetAttribute("getPressed"), CallType.Method, ctrl)
+            CallByName(Addin, el.GetAttribute("onAction"), CallType.Method, ctrl, Not pressed)
+        Else
+            CallByName(Addin, el.GetAttribute("onAction"), CallType.Method, ctrl)
+        End If
+    End Sub
+
+    ''' <summary>Double-clicks the cell "Sheet!B1", as the user does in Excel.</summary>
+    Public Sub DoubleClick(ByVal address As String)
+        Xl.RaiseSheetBeforeDoubleClick(Xl.ActiveSheet, Range(address))
+    End Sub
+
+    ''' <summary>
+    ''' Calls a worksheet function by name. It is served by a second instance of the add-in, as for
+    ''' an automation add-in.
+    ''' </summary>
+    Public Function CallFunction(ByVal name As String, ByVal ParamArray args() As Object) As Object
+        If functions Is Nothing Then
+            functions = CreateObject("WelleRia.AddinModule")
+            functions.OnConnection(Xl, ext_ConnectMode.ext_cm_AfterStartup, Nothing, custom)
+        End If
+        Return CallByName(functions, name, CallType.Method, args)
+    End Function
+
+    ''' <summary>Shuts the add-in down as Excel does when it closes.</summary>
+    Public Sub Shutdown()
+        Dim ext As IDTExtensibility2 = Addin
+        ext.OnBeginShutdown(custom)
+        If functions IsNot Nothing Then functions.OnDisconnection(ext_DisconnectMode.ext_dm_HostShutdown, custom)
+        ext.OnDisconnection(ext_DisconnectMode.ext_dm_HostShutdown, custom)
+    End Sub
+End Class

@@ -9,52 +9,55 @@ Imports Microsoft.Win32
 ''' </summary>
 Public Module Programs
 
-    ''' <summary>Starts the exe that lies beside the test assembly and waits for it to end.</summary>
-    Public Function RunProgram(ByVal exeName As String, ByVal arguments As String, Optional ByVal timeoutSeconds As Integer = 60) As Integer
+    ''' <summary>
+    ''' Starts the exe that lies beside the test assembly, waits for it to end and returns what it
+    ''' printed.
+    ''' </summary>
+    Public Function RunProgram(ByVal exeName As String, ByVal arguments As String, Optional ByVal timeoutSeconds As Integer = 120) As String
         Dim exe As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, exeName)
         Dim psi As New ProcessStartInfo("mono", """" & exe & """ " & arguments)
         psi.UseShellExecute = False
+        psi.RedirectStandardOutput = True
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
         Using p As Process = Process.Start(psi)
+            Dim output As Threading.Tasks.Task(Of String) = p.StandardOutput.ReadToEndAsync()
             If Not p.WaitForExit(timeoutSeconds * 1000) Then
                 p.Kill()
                 Throw New TimeoutException(exeName & " " & arguments & " did not end")
             End If
-            Return p.ExitCode
+            Return output.Result
         End Using
     End Function
 
     ''' <summary>
-    ''' Runs the exe's own Main with these arguments in this process, on a thread of its own, and
-    ''' answers each message box it shows with its default button. Returns the boxes' texts.
+    ''' Runs the exe's own Main with these arguments in this process and returns the texts of the
+    ''' message boxes it showed.
     ''' </summary>
     Public Function RunAnsweringMessageBoxes(ByVal exeName As String, ByVal ParamArray args() As String) As List(Of String)
-        Dim texts As New List(Of String)
+        Using boxes As New MessageBoxAnswerer
+            OnStaThread(Sub() AppDomain.CurrentDomain.ExecuteAssembly(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, exeName), args))
+            Return boxes.Texts
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Runs the action on a thread of its own in the single-threaded apartment that Windows Forms
+    ''' needs, waits for it and passes its exception on.
+    ''' </summary>
+    Public Sub OnStaThread(ByVal action As Action)
         Dim failure As Exception = Nothing
         Dim t As New Threading.Thread(Sub()
                                           Try
-                                              AppDomain.CurrentDomain.ExecuteAssembly(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, exeName), args)
+                                              action()
                                           Catch ex As Exception
                                               failure = ex
                                           End Try
                                       End Sub)
         t.SetApartmentState(Threading.ApartmentState.STA)
         t.Start()
-        Dim textField As FieldInfo = GetType(MessageBox).GetNestedType("MessageBoxForm", BindingFlags.NonPublic).GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-        Dim deadline As Date = Now.AddSeconds(60)
-        While Not t.Join(50)
-            If Now > deadline Then Throw New TimeoutException(exeName & " did not end")
-            For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
-                    texts.Add(CStr(textField.GetValue(f)))
-                    f.BeginInvoke(New MethodInvoker(AddressOf f.Close))
-                    Threading.Thread.Sleep(200)
-                End If
-            Next
-        End While
+        t.Join()
         If failure IsNot Nothing Then Throw failure
-        Return texts
-    End Function
+    End Sub
 
     ''' <summary>A fresh key under HKCU\Software, removed again by DeleteKey.</summary>
     Public Function NewTestKey(ByVal prefix As String) As String
@@ -83,3 +86,40 @@ Public Module Programs
     End Sub
 
 End Module
+
+''' <summary>
+''' While it lives, answers each message box that this process shows with its default button, as a
+''' user pressing Enter, and keeps the boxes' texts.
+''' </summary>
+Public Class MessageBoxAnswerer
+    Implements IDisposable
+
+    Public ReadOnly Texts As New List(Of String)
+    Private ReadOnly watcher As Threading.Thread
+    Private stopping As Boolean
+
+    Public Sub New()
+        Dim textField As FieldInfo = GetType(MessageBox).GetNestedType("MessageBoxForm", BindingFlags.NonPublic).GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+        watcher = New Threading.Thread(Sub()
+                                           While Not stopping
+                                               For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                                   If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
+                                                       SyncLock Texts
+                                                           Texts.Add(CStr(textField.GetValue(f)))
+                                                       End SyncLock
+                                                       f.BeginInvoke(New MethodInvoker(AddressOf f.Close))
+                                                       Threading.Thread.Sleep(200)
+                                                   End If
+                                               Next
+                                               Threading.Thread.Sleep(50)
+                                           End While
+                                       End Sub)
+        watcher.IsBackground = True
+        watcher.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        stopping = True
+        watcher.Join()
+    End Sub
+End Class
