@@ -3,7 +3,7 @@
 set -u
 cd "$(dirname "$0")/.."
 export MONO_IOMAP=all
-dotnet build WelleRia.sln -v quiet -nologo || exit 1
+dotnet build WelleRia.sln -v quiet -nologo -clp:ErrorsOnly || exit 1
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 # The programs keep their settings in Mono's registry under HOME: the tests get a HOME of their own.
 export HOME="$PWD/artifacts/home"; rm -rf "$HOME"; mkdir -p "$HOME"

@@ -164,9 +164,13 @@ Public Class Session
         End If
     End Sub
 
-    ''' <summary>Double-clicks the cell "Sheet!B1", as the user does in Excel.</summary>
+    ''' <summary>
+    ''' Double-clicks the cell "Sheet!B1", as the user does in Excel: the first click selects it.
+    ''' </summary>
     Public Sub DoubleClick(ByVal address As String)
-        Xl.RaiseSheetBeforeDoubleClick(Xl.ActiveSheet, Range(address))
+        Dim cell As Excel.Range = Range(address)
+        cell.Select()
+        Xl.RaiseSheetBeforeDoubleClick(Xl.ActiveSheet, cell)
     End Sub
 
     ''' <summary>

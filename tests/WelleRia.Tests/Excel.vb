@@ -41,6 +41,18 @@ Public Class ExcelFixture
         If failure IsNot Nothing Then Throw failure
     End Sub
 
+    ''' <summary>The add-in's macro object (VBAInstance), which loads forms, sets their options and runs them.</summary>
+    Public Shared Function Vba() As Object
+        Return Session.Addin.GetAddinInstance()
+    End Function
+
+    ''' <summary>The values of the named sheet of the active workbook, row by row, as text.</summary>
+    Public Shared Function SheetRows(ByVal name As String) As List(Of String())
+        Dim ws As Excel.Worksheet = Nothing
+        OnUi(Sub() ws = Session.Xl.ActiveWorkbook.Worksheets(name))
+        Return Rows(ws)
+    End Function
+
     ''' <summary>A new workbook whose first sheet holds these rows from A1 on, active and selected at A1.</summary>
     Public Shared Function NewBook(ByVal ParamArray rows()() As Object) As Excel.Worksheet
         Dim ws As Excel.Worksheet = Nothing
