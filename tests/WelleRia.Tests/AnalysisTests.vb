@@ -10,7 +10,7 @@ Public Class AnalysisTests
         ExcelFixture.NewBook({"Amount"}, {2}, {4}, {4}, {4}, {5}, {5}, {7}, {9})
         ExcelFixture.OnUi(Sub()
                               Dim vba As Object = ExcelFixture.Vba()
-                              vba.FormLoad("Stats", "", True)
+                              vba.FormLoad("Stats")
                               vba.CheckListItem("lstColumns", "Amount")
                               vba.FormExecute()
                           End Sub)

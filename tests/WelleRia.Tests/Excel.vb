@@ -41,6 +41,20 @@ Public Class ExcelFixture
         If failure IsNot Nothing Then Throw failure
     End Sub
 
+    ''' <summary>Closes the add-in's open forms and returns their names.</summary>
+    Public Shared Function CloseForms() As List(Of String)
+        Dim names As New List(Of String)
+        OnUi(Sub()
+                 For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                     If f.Visible Then
+                         names.Add(f.Name)
+                         f.Close()
+                     End If
+                 Next
+             End Sub)
+        Return names
+    End Function
+
     ''' <summary>The add-in's macro object (VBAInstance), which loads forms, sets their options and runs them.</summary>
     Public Shared Function Vba() As Object
         Return Session.Addin.GetAddinInstance()

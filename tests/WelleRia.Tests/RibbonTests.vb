@@ -1,4 +1,3 @@
-Imports System.Windows.Forms
 Imports Excel = Microsoft.Office.Interop.Excel
 
 ''' <summary>Ribbon commands, clicked as Office clicks them.</summary>
@@ -8,19 +7,11 @@ Public Class RibbonTests
     Public Sub New(ByVal excel As ExcelFixture)
     End Sub
 
-    ''' <summary>The forms of the add-in open after the click; they are closed again.</summary>
+    ''' <summary>The forms of the add-in that the click opens; they are closed again.</summary>
     Private Function OpenedForms(ByVal id As String) As List(Of String)
-        Dim names As New List(Of String)
-        ExcelFixture.OnUi(Sub()
-                              ExcelFixture.Session.ClickRibbon(id)
-                              For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                  If f.Visible Then
-                                      names.Add(f.Name)
-                                      f.Close()
-                                  End If
-                              Next
-                          End Sub)
-        Return names
+        ExcelFixture.CloseForms()
+        ExcelFixture.OnUi(Sub() ExcelFixture.Session.ClickRibbon(id))
+        Return ExcelFixture.CloseForms()
     End Function
 
     <Fact>
