@@ -1,8 +1,10 @@
 #!/usr/bin/env bash
-# Builds every part and runs all tests under mono and Xvfb; ends with the line "N passed, N failed".
+# Starts the test database, builds every part and runs all tests under mono and Xvfb; ends with the
+# line "N passed, N failed".
 set -u
 cd "$(dirname "$0")/.."
 export MONO_IOMAP=all
+bash tests/db-setup.sh || exit 1
 dotnet build WelleRia.sln -v quiet -nologo -clp:ErrorsOnly || exit 1
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 # The programs keep their settings in Mono's registry under HOME: the tests get a HOME of their own.

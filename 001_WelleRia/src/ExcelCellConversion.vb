@@ -500,9 +500,9 @@ Module ExcelCellConversion
             Case 0
                 AdjustTrim = LTrim(txt2)                                'do left trim
             Case 1
-                AdjustTrim = Trim(txt2)                                 'do both ends
+                AdjustTrim = RTrim(txt2)                                'do right trim
             Case 2
-                ' This gives the same result as case 1.
+                ' LTrim after Trim changes nothing, so this trims both ends.
                 AdjustTrim = LTrim(Trim(txt2))                          'reverse
             Case 3
                 AdjustTrim = Replace(txt2, " ", "")                     'all spaces

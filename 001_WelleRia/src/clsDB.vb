@@ -142,7 +142,7 @@ Friend Class clsDB
             Database = oOdbcConnection.Database
             DataSource = oOdbcConnection.DataSource
 
-            If (oOdbcConnection.Driver.ToUpper.Contains("MYODBC")) Then 'MySQL
+            If (oOdbcConnection.Driver.ToUpper.Contains("MYODBC") Or oOdbcConnection.Driver.ToUpper.Contains("MAODBC")) Then 'MySQL, MariaDB
                 Me.dbmsType = 3
                 dbmsName = "MySQL"
 
@@ -394,7 +394,7 @@ Friend Class clsDB
 
         ' Column restrictions run catalog, schema, table, column, and only the table slot is
         ' filled.
-        fName = New String() {"", "", TableName, ""}
+        fName = New String() {Nothing, Nothing, TableName, ""}
 
         Dim t As DataTable
         Dim r As DataRow

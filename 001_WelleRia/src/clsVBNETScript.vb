@@ -1,4 +1,6 @@
-Imports System.CodeDom.Compiler
+Imports Microsoft.CodeAnalysis
+Imports Microsoft.CodeAnalysis.Text
+Imports Microsoft.CodeAnalysis.VisualBasic
 Imports System.Reflection
 
 ''' <summary>
@@ -16,32 +18,31 @@ Friend Class clsVBNETScript
     ''' gScriptErrorColumn, which are also shown unless bQuiet.
     ''' </summary>
     Public Function Compile(ByVal ScriptText As String, Optional ByVal bQuiet As Boolean = False) As Boolean
-        Dim Params As New CompilerParameters
-        Params.GenerateInMemory = True
-        Params.GenerateExecutable = False
-        Params.ReferencedAssemblies.Add("System.dll")
-        Params.ReferencedAssemblies.Add("Microsoft.VisualBasic.dll")
-
-        Dim Results As CompilerResults
-        Using Provider As New Microsoft.VisualBasic.VBCodeProvider
-            Results = Provider.CompileAssemblyFromSource(Params, ScriptText)
-        End Using
-
-        For Each e As CompilerError In Results.Errors
-            If Not e.IsWarning Then
-                gScriptError = CInt(jwVal(Mid(e.ErrorNumber, 3)))
-                gScriptErrorDesc = e.ErrorText
-                gScriptErrorLine = e.Line
-                gScriptErrorColumn = e.Column
-                gScriptErrorText = ""
-                Dim Lines() As String = Split(Replace(ScriptText, vbCrLf, vbLf), vbLf)
-                If e.Line >= 1 And e.Line <= Lines.Length Then gScriptErrorText = Lines(e.Line - 1)
-                If Not bQuiet Then ScriptDisplayError()
-                Return False
-            End If
+        Dim Refs As New List(Of MetadataReference)
+        For Each t As Type In {GetType(Object), GetType(Uri), GetType(Microsoft.VisualBasic.Constants)}
+            Refs.Add(MetadataReference.CreateFromFile(t.Assembly.Location))
         Next
+        Dim Compilation As VisualBasicCompilation = VisualBasicCompilation.Create("adScript" & Guid.NewGuid().ToString("N"), _
+            {VisualBasicSyntaxTree.ParseText(ScriptText)}, Refs, New VisualBasicCompilationOptions(OutputKind.DynamicallyLinkedLibrary))
 
-        ScriptAssembly = Results.CompiledAssembly
+        Using Image As New IO.MemoryStream
+            Dim Result As Emit.EmitResult = Compilation.Emit(Image)
+            For Each d As Diagnostic In Result.Diagnostics
+                If d.Severity = DiagnosticSeverity.Error Then
+                    Dim Position As LinePosition = d.Location.GetLineSpan().StartLinePosition
+                    gScriptError = CInt(jwVal(Mid(d.Id, 3)))
+                    gScriptErrorDesc = d.GetMessage()
+                    gScriptErrorLine = Position.Line + 1
+                    gScriptErrorColumn = Position.Character + 1
+                    gScriptErrorText = ""
+                    Dim Lines() As String = Split(Replace(ScriptText, vbCrLf, vbLf), vbLf)
+                    If Position.Line < Lines.Length Then gScriptErrorText = Lines(Position.Line)
+                    If Not bQuiet Then ScriptDisplayError()
+                    Return False
+                End If
+            Next
+            ScriptAssembly = [Assembly].Load(Image.ToArray())
+        End Using
         Return True
     End Function
 

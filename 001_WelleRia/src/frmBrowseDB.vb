@@ -367,8 +367,8 @@ Friend Class frmBrowseDB
             RowGrids.Add(rowGrid, tblName)
 
             Dim Restrictions(3) As String
-            Restrictions(0) = ""    'table_catalog
-            Restrictions(1) = ""    'table_schema
+            Restrictions(0) = Nothing    'table_catalog
+            Restrictions(1) = Nothing    'table_schema
             Restrictions(2) = tblName    'table_name
             Restrictions(3) = ""    'column_name
             ' The Columns schema is restricted by table name alone. Catalog, schema and column are

@@ -49,7 +49,7 @@ Public Class frmImportDB
         Call Me.Close()
     End Sub
 
-    Private Sub cmdDone_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDone.Click
+    Public Sub cmdDone_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDone.Click
         Dim i As Integer, k As Integer
         Dim nRowsImported As Integer
         Dim nTablesImported As Integer

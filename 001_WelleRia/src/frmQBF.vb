@@ -539,6 +539,7 @@ noQueryResultslabel:
     ''' The builder opens as soon as the dialog appears. Cancelling it closes the whole dialog.
     ''' </summary>
     Private Sub frmQBF_Shown(sender As Object, e As System.EventArgs) Handles Me.Shown
+        RemoveHandler Me.Shown, AddressOf frmQBF_Shown ' Mono raises Shown again when the builder's Me.Show() re-shows the form
         cmdFormula_Click(sender, e)
     End Sub
 End Class

@@ -670,6 +670,9 @@ Module modDispatch
 								Case "DeleteTagCols"
 									xlDeleteTagCols("", "")
 									Exit Sub
+								Case "FormatTaggedRows"
+									If wksSchema.Init() Then wksSchema.FormatTaggedRows(True)
+									Exit Sub
 								Case "FindFirstTag"
 									' Find codes are 0 first, 1 next, 2 previous and 3 last.
 									xlFindTags(0)

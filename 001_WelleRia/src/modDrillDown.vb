@@ -42,19 +42,21 @@ Module modDrillDown
     ''' <summary>
     ''' Links cell (r, c) to the drill-down in sCode, which is the text shown, ":" and the
     ''' drill-down. The link points at the cell itself and carries the drill-down as its screen
-    ''' tip. A cell that holds the code itself gets the code's text instead.
+    ''' tip. A cell that holds the code itself, or nothing, gets the code's text.
     ''' </summary>
     Public Sub xlDrillDownCreateHyperLink(ByVal Sheet As Worksheet, ByVal r As Integer, ByVal c As Integer, ByVal sCode As String)
         Dim i As Integer
         Dim sText As String
         Dim oCell As Range
+        Dim d As Double
         On Error Resume Next
         i = InStr(sCode, ":" & xlDrillDownPrefix)
         If i = 0 Then Exit Sub
         sText = Left(sCode, i - 1)
         oCell = Sheet.Range(xlMakeCellRange(r, c))
-        If CStr(oCell.Value) = sCode Then
-            If IsNumeric(sText) Then oCell.Value = CDbl(sText) Else oCell.Value = sText
+        If CStr(oCell.Value) = sCode OrElse oCell.Value Is Nothing Then
+            ' A band label such as "180+" stays text (IsNumeric would take the trailing sign).
+            If Double.TryParse(sText, Globalization.NumberStyles.Float Or Globalization.NumberStyles.AllowThousands, Nothing, d) Then oCell.Value = d Else oCell.Value = sText
         End If
         Sheet.Hyperlinks.Add(Anchor:=oCell, Address:="", SubAddress:="'" & Sheet.Name & "'!" & xlMakeCellRange(r, c), ScreenTip:=Mid(sCode, i + 1))
     End Sub

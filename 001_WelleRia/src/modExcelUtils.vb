@@ -2210,12 +2210,12 @@ L0:
 
             Select Case Keys.nKeys
                 Case 1
-                    sht.Range(rng).Sort(key1:=sht.Range(cols(1)), Order1:=Keys.Order(1))
+                    sht.Range(rng).Sort(key1:=sht.Range(cols(1)), Order1:=Keys(1))
                 Case 2
-                    sht.Range(rng).Sort(key1:=sht.Range(cols(1)), Order1:=Keys.Order(1), key2:=sht.Range(cols(2)), Order2:=Keys.Order(2))
+                    sht.Range(rng).Sort(key1:=sht.Range(cols(1)), Order1:=Keys(1), key2:=sht.Range(cols(2)), Order2:=Keys(2))
                 ' Range.Sort takes at most three keys, so keys 4 to 6 are ignored.
                 Case 3, 4, 5, 6
-                    sht.Range(rng).Sort(key1:=sht.Range(cols(1)), Order1:=Keys.Order(1), key2:=sht.Range(cols(2)), Order2:=Keys.Order(2), key3:=sht.Range(cols(3)), Order3:=Keys.Order(3))
+                    sht.Range(rng).Sort(key1:=sht.Range(cols(1)), Order1:=Keys(1), key2:=sht.Range(cols(2)), Order2:=Keys(2), key3:=sht.Range(cols(3)), Order3:=Keys(3))
                 Case Else
 
             End Select

@@ -102,7 +102,7 @@ Module modExcelWorkbookIndex
                   Notes = ReDimPreserve1d(Notes, nComments + SheetComments(0)) ' stash new comments but keep old ones
                 End If
                 For iNote = 1 To SheetComments(0)
-                  Notes(nComments + iNote, 1) = SheetComments(iNote) ' stash the new comment
+                  Notes(nComments + iNote) = SheetComments(iNote) ' stash the new comment
                 Next iNote
                 nComments = nComments + SheetComments(0)
               End If
@@ -326,7 +326,7 @@ Module modExcelWorkbookIndex
 
     ' loop thru the original array contents and restore as needed:
     For i = 1 To rowUBound
-      NewCells(i, 1) = Cells(i)
+      NewCells(i) = Cells(i)
     Next
 
     Return NewCells

@@ -563,7 +563,7 @@ exit_sub:
         Try
             If System.Windows.Forms.Application.OpenForms.Count > 0 Then
                 For Each frm As Form In System.Windows.Forms.Application.OpenForms
-                    If frm.Name = "frmSheetNavigator" Then
+                    If frm.Name = "frmWKSNavigator" Then
                         WorksheetNavigatorForm = frm
                         Exit For
                     End If

@@ -90,8 +90,9 @@ Module modGlobals
         AppMajorVersion = oInfo.Version.Major
         AppMinorVersion = oInfo.Version.Minor
         AppRevision = oInfo.Version.Revision
-        AppDll = GetType(AddinModule).Assembly.Location
-        AppPath = oInfo.DirectoryPath
+        ' The installed file, not the shadow copy a host may load (its folder holds no data files).
+        AppDll = New Uri(GetType(AddinModule).Assembly.CodeBase).LocalPath
+        AppPath = IO.Path.GetDirectoryName(AppDll)
         ProductPath = AppPath
         AppLanguagePath = ProductPath
 
@@ -122,6 +123,12 @@ Module modGlobals
         bTerminalServer = System.Windows.Forms.SystemInformation.TerminalServerSession
         bWarnOnRevert = xlaGetSettingChecked("Settings", "WarnOnRevert", True)
         bDisableAccelerator = xlaGetSettingChecked("Settings", "DisableAccelerator", True)
+        bCommentLogging = xlaGetSettingChecked("Settings", "CommentLogging", False)
+        bTagEntireRow = xlaGetSettingChecked("Settings", "TagEntireRow", False)
+        MaxWorksheetShortcuts = xlaGetSetting("Settings", "MaxWorksheetShortcuts", 50, True)
+        gMaxRowsForQuickStats = xlaGetSetting("Settings", "MaxRowsForQuickStats", 1000, True)
+        ' The user folder and its Extensions folder, which the code reads and writes as present.
+        CreateFolder(PathAppend(UserFolder(), "Extensions", "", ""))
         gAffId = xlaGetSettingEX("Settings", "AffId", "", False)
         SetLocaleInfo()
         SetCustomerInfo()

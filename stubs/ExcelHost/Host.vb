@@ -103,6 +103,7 @@ Public Class Session
     ''' ribbon XML, the ribbon's onLoad.
     ''' </summary>
     Public Sub New(ByVal books As IEnumerable(Of String))
+        OdbcMetaData.Supply()
         Xl = CreateObject("Excel.Application")
         For Each book As String In books
             Xl.Workbooks.Open(IO.Path.GetFullPath(book))

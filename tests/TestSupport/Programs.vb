@@ -89,7 +89,9 @@ End Module
 
 ''' <summary>
 ''' While it lives, answers each message box that this process shows with its default button, as a
-''' user pressing Enter, and keeps the boxes' texts.
+''' user pressing Enter, and keeps the boxes' texts. The add-in's own message box counts as one.
+''' Given a dialog's form name, it also hands that dialog, each time it shows, to answer (on the
+''' dialog's thread), which fills it in and presses a button as a user would.
 ''' </summary>
 Public Class MessageBoxAnswerer
     Implements IDisposable
@@ -98,16 +100,20 @@ Public Class MessageBoxAnswerer
     Private ReadOnly watcher As Threading.Thread
     Private stopping As Boolean
 
-    Public Sub New()
+    Public Sub New(Optional ByVal dialogName As String = Nothing, Optional ByVal answer As Action(Of Form) = Nothing)
         Dim textField As FieldInfo = GetType(MessageBox).GetNestedType("MessageBoxForm", BindingFlags.NonPublic).GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
         watcher = New Threading.Thread(Sub()
                                            While Not stopping
                                                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                                   If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
+                                                   ' The add-in's own box (jwMsgBox) is frmMsgBox, its text in Label1.
+                                                   If (f.GetType().Name = "MessageBoxForm" OrElse f.Name = "frmMsgBox") AndAlso f.Visible Then
                                                        SyncLock Texts
-                                                           Texts.Add(CStr(textField.GetValue(f)))
+                                                           Texts.Add(If(f.Name = "frmMsgBox", f.Controls.Find("Label1", True)(0).Text, CStr(textField.GetValue(f))))
                                                        End SyncLock
                                                        f.BeginInvoke(New MethodInvoker(AddressOf f.Close))
+                                                       Threading.Thread.Sleep(200)
+                                                   ElseIf dialogName IsNot Nothing AndAlso f.Name = dialogName AndAlso f.Visible Then
+                                                       f.BeginInvoke(New MethodInvoker(Sub() answer(f)))
                                                        Threading.Thread.Sleep(200)
                                                    End If
                                                Next

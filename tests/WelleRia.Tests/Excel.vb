@@ -55,6 +55,26 @@ Public Class ExcelFixture
         Return names
     End Function
 
+    ''' <summary>The control of this name on the form, at any depth.</summary>
+    Public Shared Function Find(Of T As Control)(ByVal f As Control, ByVal name As String) As T
+        Return CType(f.Controls.Find(name, True)(0), T)
+    End Function
+
+    ''' <summary>
+    ''' Answers, as the user would, the next modal dialog that the add-in opens on its thread (the one
+    ''' named so, or any): call it before the command that opens the dialog.
+    ''' </summary>
+    Public Shared Sub WhenDialogShown(ByVal answer As Action(Of Form), Optional ByVal name As String = "")
+        Dim h As EventHandler = Nothing
+        h = Sub()
+                Dim f As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso x.Modal AndAlso (name = "" OrElse x.Name = name))
+                If f Is Nothing Then Return
+                RemoveHandler Application.Idle, h
+                answer(f)
+            End Sub
+        OnUi(Sub() AddHandler Application.Idle, h)
+    End Sub
+
     ''' <summary>The add-in's macro object (VBAInstance), which loads forms, sets their options and runs them.</summary>
     Public Shared Function Vba() As Object
         Return Session.Addin.GetAddinInstance()
@@ -85,6 +105,11 @@ Public Class ExcelFixture
                  ws.Range("A1").Select()
              End Sub)
         Return ws
+    End Function
+
+    ''' <summary>The rows of the sheet's used range as lines of comma-separated values.</summary>
+    Public Shared Function Lines(ByVal ws As Excel.Worksheet) As IEnumerable(Of String)
+        Return Rows(ws).Select(Function(r) String.Join(",", r))
     End Function
 
     ''' <summary>The values of the sheet's used range, row by row, as text.</summary>

@@ -1,0 +1,106 @@
+Imports System.Windows.Forms
+Imports Excel = Microsoft.Office.Interop.Excel
+
+''' <summary>The Columns commands, run through the add-in's macro object behind the licence check.</summary>
+<Collection("Excel")>
+Public Class ColumnsTests
+
+    Public Sub New(ByVal excel As ExcelFixture)
+    End Sub
+
+    ''' <summary>Loads the form as a macro does, shows it and returns it.</summary>
+    Private Shared Function Load(ByVal name As String) As Form
+        Dim f As Form = Nothing
+        ExcelFixture.OnUi(Sub()
+                              f = ExcelFixture.Vba().FormLoad(name)
+                              ExcelFixture.Vba().FormShow()
+                          End Sub)
+        Assert.NotNull(f)
+        Return f
+    End Function
+
+    Private Shared Sub Click(ByVal f As Form, ByVal button As String)
+        ExcelFixture.OnUi(Sub() ExcelFixture.Find(Of Button)(f, button).PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub ArrangeColumnsMovesTheSelectedColumnUp()
+        Dim ws As Excel.Worksheet = ExcelFixture.NewBook({"Name", "Amount", "City"}, {"a", 1, "x"}, {"b", 2, "y"})
+        Dim f As Form = Load("ArrangeColumns")
+        ExcelFixture.OnUi(Sub() ExcelFixture.Vba().SelectListItem("lstColumns", "City"))
+        Click(f, "cmdMoveUp")
+        Assert.Equal({"Name,City,Amount", "a,x,1", "b,y,2"}, ExcelFixture.Lines(ws))
+        Assert.Equal({"Name", "City", "Amount"}, ExcelFixture.Find(Of ListBox)(f, "lstColumns").Items.Cast(Of Object)().Select(Function(i) i.ToString()))
+        ExcelFixture.CloseForms()
+    End Sub
+
+    <Fact>
+    Public Sub AddCalculatedColumnAddsTheBuiltFormulaAtTheSelection()
+        Dim ws As Excel.Worksheet = ExcelFixture.NewBook({"Name", "Amount"}, {"a", 1}, {"b", 2}, {"c", 5})
+        ExcelFixture.OnUi(Sub() ws.Range("B2").Select())
+        Dim f As Form = Load("AddCalculatedColumns")
+        ExcelFixture.WhenDialogShown(Sub(b)
+                                         ExcelFixture.Find(Of TextBox)(b, "txtExpr").Text = "Amount * 10"
+                                         ExcelFixture.Find(Of Button)(b, "cmdDone").PerformClick()
+                                     End Sub, "frmBuildCriteria")
+        ExcelFixture.OnUi(Sub()
+                              ExcelFixture.Find(Of Button)(f, "cmdFormula").PerformClick()
+                              ExcelFixture.Find(Of TextBox)(f, "txtColumnName").Text = "Tenfold"
+                              ExcelFixture.Find(Of Button)(f, "cmdAdd").PerformClick()
+                          End Sub)
+        ExcelFixture.CloseForms()
+        Assert.Equal({"Name,Tenfold,Amount", "a,10,1", "b,20,2", "c,50,5"}, ExcelFixture.Lines(ws))
+    End Sub
+
+    <Fact>
+    Public Sub SplitColumnsAddsTheLeftCharactersAsANewColumn()
+        Dim ws As Excel.Worksheet = ExcelFixture.NewBook({"Code", "Amount"}, {"AB12", 1}, {"CD34", 2})
+        Dim f As Form = Load("SplitColumn")
+        ExcelFixture.OnUi(Sub()
+                              ExcelFixture.Vba().CheckListItem("lstColumns", "Code")
+                              ExcelFixture.Find(Of CheckBox)(f, "chkLeft").Checked = True
+                              ExcelFixture.Find(Of TextBox)(f, "txtLeft").Text = "Prefix"
+                              ExcelFixture.Find(Of TextBox)(f, "txtLeftN").Text = "2"
+                              ExcelFixture.Vba().FormExecute()
+                          End Sub)
+        Assert.Equal({"Code,Code.Prefix,Amount", "AB12,AB,1", "CD34,CD,2"}, ExcelFixture.Lines(ws))
+    End Sub
+
+    <Fact>
+    Public Sub CombineColumnsJoinsThePickedColumnsWithTheSeparator()
+        Dim ws As Excel.Worksheet = ExcelFixture.NewBook({"First", "Last"}, {"Ann", "Lee"}, {"Bo", "Kim"})
+        Dim f As Form = Load("CombineColumns")
+        ExcelFixture.OnUi(Sub()
+                              Dim vba As Object = ExcelFixture.Vba()
+                              vba.SelectListItem("lstColumns", "First")
+                              ExcelFixture.Find(Of Button)(f, "cmdAdd").PerformClick()
+                              ExcelFixture.Find(Of TextBox)(f, "txtSeparator").Text = " "
+                              ExcelFixture.Find(Of Button)(f, "cmdAddSep").PerformClick()
+                              vba.SelectListItem("lstColumns", "Last")
+                              ExcelFixture.Find(Of Button)(f, "cmdAdd").PerformClick()
+                              vba.FormExecute()
+                          End Sub)
+        Assert.Equal({"First,Last,CombinedColumns", "Ann,Lee,Ann Lee", "Bo,Kim,Bo Kim"}, ExcelFixture.Lines(ws))
+    End Sub
+
+    <Fact>
+    Public Sub ColumnPropertiesListsTheSelectedColumnsCells()
+        Dim ws As Excel.Worksheet = ExcelFixture.NewBook({"Name", "Amount"}, {"a", 1.25}, {"b", 2})
+        ExcelFixture.OnUi(Sub()
+                              ws.Range("B4").Formula = "=B2*2"
+                              ws.Range("B1:B4").Select()
+                          End Sub)
+        Dim grid As DataGridView = ExcelFixture.Find(Of DataGridView)(Load("CellValues"), "Grid")
+        Dim header As String = "", cells As New List(Of String)
+        ExcelFixture.OnUi(Sub()
+                              header = grid.Columns(1).HeaderCell.Value & "|" & grid.Columns(2).HeaderCell.Value
+                              For Each row As DataGridViewRow In grid.Rows
+                                  cells.Add(String.Join("|", Enumerable.Range(0, 6).Select(Function(c) Convert.ToString(row.Cells(c).Value, Globalization.CultureInfo.InvariantCulture))))
+                              Next
+                          End Sub)
+        ExcelFixture.CloseForms()
+        Assert.Equal("Amount (B)|Type (Num)", header)
+        Assert.Equal({"1|Amount|String|||General", "2|1.25|Double|2||General", "3|2|Double|0||General", "4|2.5|Double|1|=B2*2|General"}, cells)
+    End Sub
+
+End Class
