@@ -224,8 +224,7 @@ SecondSheet:
             End If
             Comment = Comment & aaMsg(1796, "# Rows: ", False) & nMatched & vbLf
             Comment = Comment & "//"
-            xlDeleteComment(Sheet, "A1")
-            xlAddComment(Sheet, "A1", Comment, True)
+            xlAddComment(Sheet, "A1", Comment)
 
             AddinModule.ExcelApp.Goto("R1C1", True)
             Sheet.Range("A2").Select()
