@@ -53,6 +53,32 @@ Public Class ColumnsTests
     End Sub
 
     <Fact>
+    Public Sub AddCalculatedColumnKeptAsFormulasReferToTheirOwnRow()
+        Dim ws As Excel.Worksheet = ExcelFixture.NewBook({"Name", "Qty", "Price"}, {"a", 1, 5}, {"b", 2, 2}, {"c", 3, 7}, {"d", 4, 1})
+        For Each add As Action(Of Form) In {Sub(f As Form) ExcelFixture.Find(Of TextBox)(f, "txtCriteria").Text = "Qty * Price",
+                                            Sub(f As Form)
+                                                ExcelFixture.Find(Of RadioButton)(f, "radioConditionalValue").Checked = True
+                                                ExcelFixture.Find(Of TextBox)(f, "txtIf").Text = "Price > 4"
+                                                ExcelFixture.Find(Of TextBox)(f, "txtIfTrue").Text = "1"
+                                                ExcelFixture.Find(Of TextBox)(f, "txtIfFalse").Text = "0"
+                                            End Sub}
+            ExcelFixture.OnUi(Sub() ws.Range("C2").Select())
+            Dim f As Form = Load("AddCalculatedColumns")
+            ExcelFixture.OnUi(Sub()
+                                  add(f)
+                                  ExcelFixture.Find(Of CheckBox)(f, "chkSaveAsValues").Checked = False
+                                  ExcelFixture.Find(Of TextBox)(f, "txtColumnName").Text = "New"
+                                  ExcelFixture.Find(Of Button)(f, "cmdAdd").PerformClick()
+                              End Sub)
+        Next
+        ExcelFixture.CloseForms()
+        Dim formulas As Object = Nothing
+        ExcelFixture.OnUi(Sub() formulas = ws.Range("C2:D3").Formula)
+        Assert.Equal({"=IF(E2 > 4,1,0)", "=B2 * E2", "=IF(E3 > 4,1,0)", "=B3 * E3"}, CType(formulas, Object(,)).Cast(Of Object)())
+        Assert.Equal({"Name,Qty,New2,New,Price", "a,1,1,5,5", "b,2,0,4,2", "c,3,1,21,7", "d,4,0,4,1"}, ExcelFixture.Lines(ws))
+    End Sub
+
+    <Fact>
     Public Sub SplitColumnsAddsTheLeftCharactersAsANewColumn()
         Dim ws As Excel.Worksheet = ExcelFixture.NewBook({"Code", "Amount"}, {"AB12", 1}, {"CD34", 2})
         Dim f As Form = Load("SplitColumn")

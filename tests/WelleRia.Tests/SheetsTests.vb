@@ -162,6 +162,16 @@ Public Class SheetsTests
         Assert.Equal({"Name,Amount,OriginalRow", "b,5,3"}, Lines("Query From Sheet1"))
     End Sub
 
+    ''' <summary>The malformed formula is refused when the temporary column is written: nothing is left in the sheet.</summary>
+    <Fact>
+    Public Sub QueryByFormulaWithAMalformedFormulaLeavesTheSheetAsItWas()
+        Dim ws As Excel.Worksheet = ExcelFixture.NewBook({"Name", "Amount"}, {"a", 1}, {"b", 5})
+        Assert.Equal({"No rows matched your criteria"}, RunForm("QBF", "", Sub(vba, frm) Ctl(frm, "txtCriteria").Text = "Amount >>> 3",
+                                                                "frmBuildCriteria", Sub(f) Press(f, "cmdCancel")))
+        Assert.Equal({"Name,Amount", "a,1", "b,5"}, ExcelFixture.Lines(ws))
+        ExcelFixture.CloseForms()
+    End Sub
+
     <Fact>
     Public Sub QueryByExampleCopiesTheRowsThatMeetTheColumnsCriteria()
         ExcelFixture.NewBook({"Name", "Amount"}, {"a", 1}, {"b", 5}, {"c", 3}, {"d", 7})
