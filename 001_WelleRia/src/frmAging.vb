@@ -651,13 +651,12 @@ Public Class frmAging
             Dim o1 As Object = rv(ri, DateColL)
             Dim dt1 As Date = jwToDate(o1)
             ' A date that jwToDate returns as jwToDateDefault counts as unreadable and goes to the
-            ' Errors/Blanks band. The amount cell is not read for such rows.
+            ' Errors/Blanks band, with its own amount.
+            Dim o2 As Object = rv(ri, AmtColL)
+            Amount = jwToDouble(o2)
             If dt1.Equals(Date1) Then
                 Band = bandErrors
             Else
-                Dim o2 As Object = rv(ri, AmtColL)
-                Amount = jwToDouble(o2)
-
                 Dim dtSpan As TimeSpan
                 dtSpan = (Me.dtAgeDate.Value - dt1.Date)
                 ValueDate = dtSpan.Days

@@ -1796,16 +1796,17 @@ Public Class frmBenford
 
         Call Writer.wksFlushEx()
 
+        ' SetKeyHyperlinks also sets Keys.KeyValues to the group's, which the count's link names.
+        Call SetKeyHyperlinks(Subset, rDetails)
+
         s = "WelleRia Drill Down: " & _
                                 "DigitalAnalysisRounded " & _
                                 "from [" & wksSchema.Sheet.Parent.FullName & "]'" & _
-                                wksSchema.Sheet.Name & "' (" & AmountFieldName & " Rounded To " & Mults & ")"
+                                wksSchema.Sheet.Name & "' (" & AmountFieldName & " Rounded To " & Mults & _
+                                IIf(Keys.nKeys > 0, " Group By " & Keys.KeyFieldValueList(","), "") & ")"
 
         ' The count sits on the row after the header, which also carries the key values.
         Call xlDrillDownCreateHyperLink(xlGetSheet("", ""), rDetails + 1, DetailsColumn, VB.Format(nBenfordRound, xlLocaleFormat("#,###")) & ":" & s)
-
-
-        Call SetKeyHyperlinks(Subset, rDetails)
 
     End Sub
     Private Sub cmbPSortCol_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbPSortCol.SelectedIndexChanged

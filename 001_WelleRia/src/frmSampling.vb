@@ -489,10 +489,9 @@ Public Class frmSampling
 
             'select random item
             r = (EndRow - StartRow + 1) * Rnd() + StartRow
-            ' Assigning the Double to an Integer rounds rather than truncates, so r in [StartRow,
-            ' EndRow + 1) can round up to EndRow + 1, and the range test below drops that draw.
-            ' With rows 2 to 10, r = 9 * Rnd() + 2, so 10.6 becomes 11 and is drawn again.
-            TempSelection = r
+            ' Int truncates r in [StartRow, EndRow + 1), so each row from StartRow to EndRow is
+            ' equally likely.
+            TempSelection = Int(r)
 
             If TempSelection > 0 And TempSelection <= EndRow Then
 

@@ -902,16 +902,16 @@ Module modBenford
 
         Call BenfordSummarizeAmounts(nRows)
 
-        ' BenfordSummed is ordered by count at this point. These are the amounts of the last two
-        ' entries in that order.
+        ' BenfordSummary is ordered by amount at this point; its last two entries are the two
+        ' largest amounts.
         i = nBenfordSummed
         If i < 2 Then
             '(Need at least 2 observations to compute the metric)
             BenfordRSF = 1
         Else
-            '(BenfordRSF is the ratio of the last summarized amount
-            'to the one before it)
-            BenfordRSF = BenfordSummed(i).Amount / BenfordSummed(i - 1).Amount
+            '(BenfordRSF is the ratio of the largest amount
+            'to the second largest)
+            BenfordRSF = BenfordSummary(nRows).Amount / BenfordSummary(nRows - 1).Amount
         End If
 
     End Sub

@@ -399,7 +399,7 @@ DoIt:
       ' The top-left cell becomes the first header. Each interior cell becomes a row of
       ' (first-column name, first-row name, value). For example, a 3 x 4 selection gives a header
       ' plus 2 * 3 = 6 data rows.
-      cptVal = xlCreateRangeArray(RowCount * (ColumnCount - 1), 3)
+      cptVal = xlCreateRangeArray(1 + (RowCount - 1) * (ColumnCount - 1), 3)
       cptVal(1, 1) = v(1, 1)
       cptVal(1, 2) = aaMsg(2370, "ColumnName", False) ' "Column Name"
       cptVal(1, 3) = aaMsg(2992, "ColumnValue", False) ' "Column Value"
@@ -412,7 +412,7 @@ DoIt:
           c = c + 1
         Next cCol
       Next cRow
-      cptRng = xlMakeRange(rg2.Row, rg2.Column, rg2.Row + RowCount * (ColumnCount - 1) - 1, rg2.Column + 2)
+      cptRng = xlMakeRange(rg2.Row, rg2.Column, rg2.Row + (RowCount - 1) * (ColumnCount - 1), rg2.Column + 2)
       Try
         ' The source is cleared before writing so that a destination overlapping the selection
         ' keeps the new values. The data survives only in v, and Clear also drops the formats.

@@ -1219,11 +1219,11 @@ L0:
         Dim row As Integer
         Dim cel As Range
 
-        ' 0 means the current selection's row or column, and -1 the used-range count.
+        ' 0 means the current selection's row or column, and -1 the used range's last one.
         If r = 0 Then
             row = CInt(ExcelApp.Selection.Row)
         ElseIf r = -1 Then
-            row = CInt(ExcelApp.ActiveSheet.UsedRange.Rows.Count)
+            row = CInt(ExcelApp.ActiveSheet.UsedRange.Rows.Count + ExcelApp.ActiveSheet.UsedRange.Row - 1)
         Else
             row = r
         End If
@@ -1231,7 +1231,7 @@ L0:
         If c = 0 Then
             col = CInt(ExcelApp.Selection.Column)
         ElseIf c = -1 Then
-            col = CInt(ExcelApp.ActiveSheet.UsedRange.Columns.Count)
+            col = CInt(ExcelApp.ActiveSheet.UsedRange.Columns.Count + ExcelApp.ActiveSheet.UsedRange.Column - 1)
         Else
             col = c
         End If

@@ -88,7 +88,7 @@ Public Class AnalysisTests
     <Fact>
     Public Sub AgeCountsItemsIntoIntervalsBackFromTheLatestDate()
         ExcelFixture.NewBook({"Invoice", "Date", "Amount"}, {"a", New Date(2024, 3, 31), 10}, {"b", New Date(2024, 3, 10), 5},
-                             {"c", New Date(2024, 1, 15), 7}, {"d", New Date(2023, 10, 1), -1})
+                             {"c", New Date(2024, 1, 15), 7}, {"e", Nothing, 3}, {"d", New Date(2023, 10, 1), -1})
         RunForm("Aging", Sub(f)
                              f.lstTotals.Text = "Amount"
                              f.txtInterval1.Text = "30"
@@ -96,8 +96,8 @@ Public Class AnalysisTests
                              f.txtInterval3.Text = "90"
                              f.txtInterval4.Text = "0"
                          End Sub)
-        ' Ages in days from 2024/03/31: 0, 21, 76 and 182.
-        Assert.Equal({"Interval|# Items|Amount", "<= 0|1|10", "<= 30|1|5", "<= 60|0|0", "<= 90|1|7", "90+|1|-1", "Errors/Blanks|0|0", "Totals|4|21"},
+        ' Ages in days from 2024/03/31: 0, 21, 76 and 182; the undated row goes to Errors/Blanks with its own amount.
+        Assert.Equal({"Interval|# Items|Amount", "<= 0|1|10", "<= 30|1|5", "<= 60|0|0", "<= 90|1|7", "90+|1|-1", "Errors/Blanks|1|3", "Totals|5|24"},
                      ExcelFixture.SheetRows("Age Of Sheet1").Select(Function(r) r(0) & "|" & r(1) & "|" & r(3)))
     End Sub
 

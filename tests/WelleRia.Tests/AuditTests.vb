@@ -52,6 +52,17 @@ Public Class AuditTests
         CType(frm.Controls.Find(button, True)(0), Button).PerformClick()
     End Sub
 
+    ''' <summary>Follows the active sheet's drill-down link whose tip holds all these parts; returns the rows it copied.</summary>
+    Private Shared Function FollowLink(ByVal ParamArray parts() As String) As List(Of String())
+        Dim drill As Excel.Worksheet = Nothing
+        ExcelFixture.OnUi(Sub()
+                              Dim ws As Excel.Worksheet = ExcelFixture.Session.Xl.ActiveSheet
+                              ws.Hyperlinks.Cast(Of Excel.Hyperlink)().First(Function(h) parts.All(Function(p) h.ScreenTip.Contains(p))).Follow()
+                              drill = ExcelFixture.Session.Xl.ActiveSheet
+                          End Sub)
+        Return ExcelFixture.Rows(drill)
+    End Function
+
     Private Shared Sub SetText(ByVal frm As Form, ByVal box As String, ByVal text As String)
         frm.Controls.Find(box, True)(0).Text = text
     End Sub
@@ -78,13 +89,7 @@ Public Class AuditTests
         Assert.Equal({"5", "1", "0", "1", "1", "0", "1", "0", "1"}, counts("West"))
         Assert.Equal("0.5", out(1)(5))
         ' The count of a digit links to its rows: West's amounts that start with 2.
-        Dim drill As Excel.Worksheet = Nothing
-        ExcelFixture.OnUi(Sub()
-                              Dim ws As Excel.Worksheet = ExcelFixture.Session.Xl.ActiveSheet
-                              ws.Hyperlinks.Cast(Of Excel.Hyperlink)().First(Function(h) h.ScreenTip.Contains("West") AndAlso h.ScreenTip.Contains("FirstDigit=2")).Follow()
-                              drill = ExcelFixture.Session.Xl.ActiveSheet
-                          End Sub)
-        Assert.Equal({({"Region", "Amount"}), ({"West", "290.5"})}, ExcelFixture.Rows(drill))
+        Assert.Equal({({"Region", "Amount"}), ({"West", "290.5"})}, FollowLink("West", "FirstDigit=2"))
     End Sub
 
     <Fact>
@@ -124,6 +129,33 @@ Public Class AuditTests
         ' Of 1000, 250, 3000, 75, 999 and 1500, two are multiples of 1000.
         Dim round As String() = out.SkipWhile(Function(r) r(0) <> "Round Number Test").ElementAt(1)
         Assert.Equal({"2", "1000"}, round.Skip(1).Take(2))
+    End Sub
+
+    ''' <summary>The relative size factor divides the largest amount by the second largest, however often others repeat.</summary>
+    <Fact>
+    Public Sub DigitalAnalysisRelativeSizeFactorDividesTheTwoLargestAmounts()
+        ExcelFixture.NewBook({"Amount"}, {250}, {1200}, {12345.67}, {250}, {1200}, {4500.01}, {250}, {1200}, {75})
+        RunForm("Benford", Sub(frm)
+                               frm.lstColumns.Text = "Amount"
+                               frm.chkRSF.Checked = True
+                               frm.chkProfile.Checked = False
+                           End Sub)
+        Dim rsf As String = ExcelFixture.SheetRows("Digital Analysis For Sheet1").SkipWhile(Function(r) r(0) <> "Relative Size Factor").ElementAt(1)(1)
+        Assert.Equal(12345.67 / 4500.01, Double.Parse(rsf, Globalization.CultureInfo.InvariantCulture), 4)
+    End Sub
+
+    ''' <summary>The count of a group's round amounts links to that group's round amounts only.</summary>
+    <Fact>
+    Public Sub DigitalAnalysisRoundNumbersLinkKeepsToItsGroup()
+        ' 1000 and 5000 are round for the default multiples and for the 1000 another test sets; 17 for neither.
+        ExcelFixture.NewBook({"Region", "Amount"}, {"East", 1000}, {"West", 2000}, {"East", 17}, {"West", 3000}, {"East", 5000})
+        RunForm("Benford", Sub(frm)
+                               frm.lstColumns.Text = "Amount"
+                               frm.cmbPSortCol.Text = "Region"
+                               frm.chkRoundNumbers.Checked = True
+                               frm.chkProfile.Checked = False
+                           End Sub)
+        Assert.Equal({({"Region", "Amount"}), ({"East", "1000"}), ({"East", "5000"})}, FollowLink("East", "Rounded"))
     End Sub
 
     <Fact>
