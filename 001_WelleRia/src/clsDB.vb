@@ -105,7 +105,9 @@ Friend Class clsDB
             Dim dt As DataTable
             Dim dr As DataRow
 
-            dt = Me.GetSchema("Tables")
+            ' MySQL: the tables of the connection's own database only (MariaDB's driver lists every
+            ' database the user can see without it).
+            dt = Me.GetSchema("Tables", New String() {If(dbmsType = clsDBTypes.MySQL, Database, Nothing), Nothing, Nothing})
 
             Me.nTables = dt.Rows.Count
             ' Sized one larger than the row count so names fill indexes 1 to nTables. With 3

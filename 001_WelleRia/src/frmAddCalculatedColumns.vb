@@ -140,9 +140,16 @@ Public Class frmAddCalculatedColumns
         DisplayHelpTopic("")
     End Sub
 
-    Private Sub cmdDone_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdDone.Click
+    Public Sub cmdDone_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdDone.Click
         EmitCloseScript()
 
+        cmdClose_Click(sender, e)
+    End Sub
+
+    ''' <summary>
+    ''' The recorded Done (the macro object's FormClose): closes without recording.
+    ''' </summary>
+    Public Sub cmdClose_Click(ByVal sender As Object, ByVal e As EventArgs)
         Me.DialogResult = Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub
@@ -489,7 +496,7 @@ Public Class frmAddCalculatedColumns
         End If
     End Sub
 
-    Private Sub cmdAdd_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdAdd.Click
+    Public Sub cmdAdd_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdAdd.Click
         ' This one has to add the column, generate the formula and insert it in all rows of 
         ' the new column.  
         Dim outColumn As Integer, outVals As Array

@@ -352,7 +352,7 @@ Public Class frmCellValues
         Call AlwaysOnTop(Me, chkAlwaysOnTop.Checked)
     End Sub
 
-    Private Sub frmCellValues_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+    Private Sub frmCellValues_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize, MyBase.Shown
         ' Resize the grid to fit the screen
         GroupBoxGrid.Height = ClientSize.Height - GroupBoxGrid.Top * 1.5
         GroupBoxGrid.Width = ClientSize.Width - GroupBoxButtons.Width - GroupBoxGrid.Left * 3

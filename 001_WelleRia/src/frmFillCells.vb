@@ -827,14 +827,14 @@ NotGood:
 
         txtFixedText.Text = xlaGetSetting(SettingsType, "txtFixedText", "")
         txtFixedNumber.Text = xlaGetSetting(SettingsType, "txtFixedNumber", "")
-        dtpFixedDate.Value = xlaGetSetting(SettingsType, "dtpFixedDate", "")
+        dtpFixedDate.Value = xlaGetSetting(SettingsType, "dtpFixedDate", Now)
 
         FillIncrementalNumbers.Checked = xlaGetSetting(SettingsType, "FillIncrementalNumbers", True)
         FillIncrementalDates.Checked = xlaGetSetting(SettingsType, "FillIncrementalDates", False)
         txtIncStart.Text = xlaGetSetting(SettingsType, "txtIncStart", "")
         txtIncInc.Text = xlaGetSetting(SettingsType, "txtIncInc", "")
         txtIncDecs.Text = xlaGetSetting(SettingsType, "txtIncDecs", "")
-        dtpIncStart.Text = xlaGetSetting(SettingsType, "dtpIncStart", Now)
+        dtpIncStart.Value = xlaGetSetting(SettingsType, "dtpIncStart", Now)
         txtIncDays.Text = xlaGetSetting(SettingsType, "txtIncDays", "")
 
         FillRandomNumbers.Checked = xlaGetSetting(SettingsType, "FillRandomNumbers", True)

@@ -34,6 +34,11 @@ Friend Class frmStatus
 
     End Sub
 
+    '' The macro object's FormLoad calls this before it shows the form; New has set it up.
+    Public Function Initialize() As Boolean
+        Return True
+    End Function
+
     Private Sub frmStatus_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' Clears formStatus and the progress delegate whenever the form closes.
         formStatus = Nothing

@@ -1108,6 +1108,9 @@ DispatchError:
 				Case "Aging"
 					CreateNewForm = New frmAging
 
+				Case "Status"
+					CreateNewForm = New frmStatus
+
 			End Select
 
 

@@ -664,7 +664,7 @@ exit_sub:
         Try
             If System.Windows.Forms.Application.OpenForms.Count > 0 Then
                 For Each frm In System.Windows.Forms.Application.OpenForms
-                    If frm.Name = "frmFillCells" Then
+                    If frm.Name = "frmFillCells" Or frm.Name = "frmConvertCells" Then
                         frm.UpdateSelectedRange(range)
                         Exit For
                     End If

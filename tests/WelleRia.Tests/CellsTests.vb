@@ -186,19 +186,41 @@ Public Class CellsTests
         Assert.Equal(New Object() {"x", "x", 3.0}, Cells(ws, "A2", "A3", "A4"))
     End Sub
 
-    ''' <summary>The form offers no conversion yet: Convert closes it and leaves the cells.</summary>
+    ''' <summary>
+    ''' Convert Selected Cells shows the selection and its size, and Convert runs the conversion picked
+    ''' by its ribbon caption on the selection: here two, one after the other.
+    ''' </summary>
     <Fact>
-    Public Sub ConvertSelectedCellsFormClosesOnConvert()
-        Dim ws As Excel.Worksheet = ExcelFixture.NewBook({"A"}, {"ann"})
-        Dim f As Form = Nothing
+    Public Sub ConvertSelectedCellsRunsTheChosenConversions()
+        Dim ws As Excel.Worksheet = ExcelFixture.NewBook({"A"}, {" ann "}, {"bob "}, {" cy"}, {" out "})
+        Dim shown As New List(Of String)
         Answering(Sub()
-                      ExcelFixture.Session.Range("Sheet1!A2").Select()
+                      ExcelFixture.Session.Range("Sheet1!A2:A4").Select()
                       Dim vba As Object = ExcelFixture.Vba()
-                      f = vba.FormLoad("ConvertCells")
-                      vba.FormExecute()
+                      For Each caption As String In {"Cell Text To Upper Case", "Remove Leading And Trailing Spaces"}
+                          Dim f As Form = vba.FormLoad("ConvertCells")
+                          Dim grid As Object = ExcelFixture.Find(Of Control)(f, "Grid")
+                          shown.Add(ExcelFixture.Find(Of Label)(f, "lblSelection").Text & ":" & String.Join("|", Enumerable.Range(1, 3).Select(Function(r) CStr(grid(r, 0)))))
+                          vba.SelectListItem("lstConversion", caption)
+                          vba.FormExecute()
+                      Next
                   End Sub)
-        Assert.True(f.IsDisposed)
-        Assert.Equal(New Object() {"ann"}, Cells(ws, "A2"))
+        Assert.Equal({"3R x 1C: ann |bob | cy", "3R x 1C: ANN |BOB | CY"}, shown)
+        Assert.Equal(New Object() {"ANN", "BOB", "CY", " out "}, Cells(ws, "A2", "A3", "A4", "A5"))
+    End Sub
+
+    ''' <summary>Fill Selected Cells opens for a user with no saved settings of it: its dates start at now.</summary>
+    <Fact>
+    Public Sub FillSelectedCellsOpensWithoutSavedSettings()
+        ExcelFixture.NewBook({"A"}, {1})
+        ExcelFixture.OnUi(Sub()
+                              Dim addin As Reflection.Assembly = GetType(WelleRia.AddinModule).Assembly
+                              Dim root As String = addin.GetType("WelleRia.modGlobals").GetField("AppHKCU").GetValue(Nothing)
+                              Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(root & "\FillCells", False)
+                              Using f As Form = addin.GetType("WelleRia.modDispatch").GetMethod("CreateNewForm").Invoke(Nothing, {"FillCells"})
+                                  Assert.True(CType(f, Object).Initialize())
+                              End Using
+                          End Sub)
     End Sub
 
     ''' <summary>The destination asked for is the selection's first cell, as the input box offers it.</summary>

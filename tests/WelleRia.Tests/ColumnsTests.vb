@@ -52,6 +52,27 @@ Public Class ColumnsTests
         Assert.Equal({"Name,Tenfold,Amount", "a,10,1", "b,20,2", "c,50,5"}, ExcelFixture.Lines(ws))
     End Sub
 
+    ''' <summary>
+    ''' A recorded Add Calculated Columns replayed: the macro sets the form's boxes, AddColumn adds the
+    ''' column and FormClose closes the form.
+    ''' </summary>
+    <Fact>
+    Public Sub ReplayedAddColumnAddsTheColumnAndCloses()
+        Dim ws As Excel.Worksheet = ExcelFixture.NewBook({"Name", "Amount"}, {"a", 1}, {"b", 2})
+        Dim f As Form = Nothing
+        ExcelFixture.OnUi(Sub()
+                              ws.Range("B2").Select()
+                              Dim vba As Object = ExcelFixture.Vba()
+                              f = vba.FormLoad("AddCalculatedColumns", "", True)
+                              ExcelFixture.Find(Of TextBox)(f, "txtColumnName").Text = "Double"
+                              ExcelFixture.Find(Of TextBox)(f, "txtCriteria").Text = "Amount*2"
+                              vba.AddColumn()
+                              vba.FormClose()
+                          End Sub)
+        Assert.True(f.IsDisposed)
+        Assert.Equal({"Name,Double,Amount", "a,2,1", "b,4,2"}, ExcelFixture.Lines(ws))
+    End Sub
+
     <Fact>
     Public Sub AddCalculatedColumnKeptAsFormulasReferToTheirOwnRow()
         Dim ws As Excel.Worksheet = ExcelFixture.NewBook({"Name", "Qty", "Price"}, {"a", 1, 5}, {"b", 2, 2}, {"c", 3, 7}, {"d", 4, 1})

@@ -103,10 +103,11 @@ Public Class ImportTests
         Return Enumerable.Range(0, CInt(grid.Rows.Count)).Select(Function(r) String.Join(",", Enumerable.Range(0, nCols).Select(Function(c) Convert.ToString(grid(r, c))))).ToList()
     End Function
 
+    ''' <summary>Browse lists the tables of the connection's own database and opens on the first, with no error box.</summary>
     <Fact>
     Public Sub OdbcBrowseShowsTheTableItsColumnsAndTheSchema()
         CreateDataSource("Customers", {"Ann", 120}, {"Bob", 75})
-        Dim rows As List(Of String) = Nothing, cols As List(Of String) = Nothing, collections As New List(Of String)
+        Dim rows As List(Of String) = Nothing, cols As List(Of String) = Nothing, collections As New List(Of String), listed As New List(Of String)
         Using boxes As New TestSupport.MessageBoxAnswerer
             ExcelFixture.OnUi(Sub()
                                   Dim vba As Object = ExcelFixture.Vba()
@@ -115,6 +116,9 @@ Public Class ImportTests
                                   vba.SelectListItem("lstTables", "Customers")
                                   Own(f, "cmdBrowse_Click")
                                   Dim browse As Object = vba.GetForm("frmBrowseDB")
+                                  For Each t As Object In Own(browse, "lstTables").Items
+                                      listed.Add(t)
+                                  Next
                                   Own(browse, "lstTables").SelectedItem = "Customers"
                                   Own(browse, "lstTables_DoubleClick")
                                   Dim page As Object = Own(browse, "TabControl1").SelectedTab
@@ -125,8 +129,18 @@ Public Class ImportTests
                                       collections.Add(t.Text)
                                   Next
                               End Sub)
+            Assert.Empty(boxes.Texts)
         End Using
         ExcelFixture.CloseForms()
+        Dim tables As New List(Of String)
+        Using conn As New OdbcConnection("DSN=" & Dsn)
+            conn.Open()
+            Dim r As OdbcDataReader = New OdbcCommand("SHOW TABLES", conn).ExecuteReader()
+            While r.Read()
+                tables.Add(r.GetString(0))
+            End While
+        End Using
+        Assert.Equal(tables.OrderBy(Function(t) t), listed.OrderBy(Function(t) t))
         Assert.Equal({"Name,Amount", "Ann,120", "Bob,75"}, rows)
         Assert.Equal({"COLUMN_NAME", "Name", "Amount"}, cols.Select(Function(r) r.Split(","c)(3)))
         Assert.Equal({"MetaDataCollections", "DataSourceInformation", "Tables", "Views", "Columns"}, collections)

@@ -324,6 +324,19 @@ Public Class WorkbooksTests
         Assert.Equal({"frmExtensions"}, ExcelFixture.CloseForms())
     End Sub
 
+    ''' <summary>A macro's status window: FormLoad("Status") opens it and StatusForm shows its texts and progress.</summary>
+    <Fact>
+    Public Sub MacroStatusFormShowsItsTexts()
+        Dim shown As String = ""
+        ExcelFixture.OnUi(Sub()
+                              Dim f As Form = ExcelFixture.Vba().FormLoad("Status", "", True)
+                              ExcelFixture.Vba().StatusForm("Importing", "file 2 of 5", 40)
+                              shown = f.Visible & "|" & Ctl(f, "lblStatus1").Text & "|" & Ctl(f, "lblStatus2").Text & "|" & Ctl(f, "pBar").Value
+                          End Sub)
+        Assert.Equal("True|Importing|file 2 of 5|40", shown)
+        Assert.Equal({"frmStatus"}, ExcelFixture.CloseForms())
+    End Sub
+
     <Fact>
     Public Sub ShutdownSavesTheOpenNavigatorsAndReleasesTheGlobals()
         ' A second Excel with its own add-in, in an application domain of its own, that starts with no navigator.
