@@ -77,7 +77,7 @@ Public Class clsQBE
     wksQBE(Column).ItemsGE = ItemsGE
     wksQBE(Column).bItemsLE = bItemsLE
     wksQBE(Column).ItemsLE = ItemsLE
-    wksQBE(Column).ItemsLE = ItemsLE
+    wksQBE(Column).bItems0 = bItems0
     wksQBE(Column).bItems0Trailing = bItems0Trailing
     wksQBE(Column).Items0Trailing = Items0Trailing
     wksQBE(Column).bPositiveItems = bPositiveItems

@@ -2203,7 +2203,7 @@ SortToSheetError:
         End If
 
         ' The last column, the tag column, is excluded from formatting.
-        TagRng = xlMakeRange(2, 1, endRow, endCol - 1)
+        TagRng = xlMakeRange(2, 1, TagCount() + 1, endCol - 1)
         ' format sheet - data rows only, show gridlines if setting is turned on
         On Error Resume Next
         ' Each setting falls back to the current font of A2.

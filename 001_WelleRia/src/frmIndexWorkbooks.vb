@@ -446,12 +446,12 @@ nextchild:
             If j = 1 Then
                 nBooks = nBooks + 1
                 totFileSize = totFileSize + wkbCells(j, oAuditSheet.nItems + 3)
+                totRows = totRows + nRowIn
+                totCols = totCols + nColIn
+                totCells = totCells + nCellIn
             End If
 
             nSheets = nSheets + 1
-            totRows = totRows + nRowIn
-            totCols = totCols + nColIn
-            totCells = totCells + nCellIn
             ' Grows the output array by nChunkSize rows and copies the filled rows across.
             ' OutputRow rises by one per copied row and is checked on every row, so it can never
             ' overshoot by more than one. Example: with nRows = 4000, row 4001 triggers a new
@@ -523,6 +523,7 @@ nextchild:
         ' already had open are read in place and left open.
         If xlIsWorkbookOpen(wkbName, sPath) Then
             wasOpen = False
+            ExcelApp.Workbooks(wkbName).Activate()
         Else
             ExcelApp.EnableEvents = False
 

@@ -125,7 +125,7 @@ Friend Class frmOptions
             chkExtendedMenus.Checked = xlaGetSettingChecked("Settings", "ExtendedMenus", True)
             chkDblClickSorts.Checked = xlaGetSettingChecked("Settings", "DoubleClickSorts", True)
             chkDblClickSortsConfirm.Checked = xlaGetSettingChecked("Settings", "DoubleClickSortsConfirm", True)
-            chkDblClickTags.Checked = xlaGetSettingChecked("Settings", "DoubleClickTags", False)
+            chkDblClickTags.Checked = xlaGetSettingChecked("Settings", "DoubleClickTags", True)
             chkCommentLogging.Checked = xlaGetSettingChecked("Settings", "CommentLogging", False)
             chkDisableAccelerator.Checked = xlaGetSettingChecked("Settings", "DisableAccelerator", True)
             chkWarnOnRevert.Checked = xlaGetSettingChecked("Settings", "WarnOnRevert", True)

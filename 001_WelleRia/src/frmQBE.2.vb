@@ -406,12 +406,12 @@ Private Sub Process(ByVal Col As Integer, ByVal startRow As Integer, ByVal endRo
     Select Case wksSchema.iColTypes(Col)
 
         Case 2 ' number
-            ParseVariantCSV(cmbItemsContaining.Text, ItemsContaining, xlaMaxSearchList)
-            ParseVariantCSV(cmbItemsEQ.Text, ItemsEQ, xlaMaxSearchList, , True)
+            ParseVariantCSV(wksQBE(Col).ItemsContaining, ItemsContaining, xlaMaxSearchList)
+            ParseVariantCSV(wksQBE(Col).ItemsEQ, ItemsEQ, xlaMaxSearchList, , True)
             ' Greater-or-equal and less-or-equal take a single bound each, so only the first value
             ' is kept.
-            ParseVariantCSV(cmbItemsGE.Text, ItemsGE, 1, , True)
-            ParseVariantCSV(cmbItemsLE.Text, ItemsLE, 1, , True)
+            ParseVariantCSV(wksQBE(Col).ItemsGE, ItemsGE, 1, , True)
+            ParseVariantCSV(wksQBE(Col).ItemsLE, ItemsLE, 1, , True)
 
             ' analyze each cell, making sure enough have been processed
             For i = startRow To endRow
@@ -428,10 +428,10 @@ Private Sub Process(ByVal Col As Integer, ByVal startRow As Integer, ByVal endRo
             Call UpdatePC(Col)
 
         Case 1 ' text
-            ParseVariantCSV(cmbItemsContaining.Text, ItemsContaining, xlaMaxSearchList)
-            ParseVariantCSV(cmbItemsEQ.Text, ItemsEQ, xlaMaxSearchList)
-            ParseVariantCSV(cmbItemsGE.Text, ItemsGE, 1)
-            ParseVariantCSV(cmbItemsLE.Text, ItemsLE, 1)
+            ParseVariantCSV(wksQBE(Col).ItemsContaining, ItemsContaining, xlaMaxSearchList)
+            ParseVariantCSV(wksQBE(Col).ItemsEQ, ItemsEQ, xlaMaxSearchList)
+            ParseVariantCSV(wksQBE(Col).ItemsGE, ItemsGE, 1)
+            ParseVariantCSV(wksQBE(Col).ItemsLE, ItemsLE, 1)
 
             For i = startRow To endRow
                 If i <= 1 Then Continue For ' TOP ROW IS FIELD NAMES
@@ -451,10 +451,10 @@ Private Sub Process(ByVal Col As Integer, ByVal startRow As Integer, ByVal endRo
             Call UpdatePC(Col)
 
         Case 3 ' date
-            ParseVariantCSV(cmbItemsContaining.Text, ItemsContaining, xlaMaxSearchList)
-            ParseVariantCSV(cmbItemsEQ.Text, ItemsEQ, xlaMaxSearchList)
-            ParseVariantCSV(cmbItemsGE.Text, ItemsGE, 1)
-            ParseVariantCSV(cmbItemsLE.Text, ItemsLE, 1)
+            ParseVariantCSV(wksQBE(Col).ItemsContaining, ItemsContaining, xlaMaxSearchList)
+            ParseVariantCSV(wksQBE(Col).ItemsEQ, ItemsEQ, xlaMaxSearchList)
+            ParseVariantCSV(wksQBE(Col).ItemsGE, ItemsGE, 1)
+            ParseVariantCSV(wksQBE(Col).ItemsLE, ItemsLE, 1)
 
             For i = startRow To endRow
                 If i <= 1 Then Continue For ' TOP ROW IS FIELD NAMES

@@ -477,11 +477,11 @@ Module modConversionUtils
         If Len(Temp) < 1 Then Exit Function
 
         Temp = Replace(Temp, " ", "")
+        Temp = Mid(Temp, 2) 'Shift one place left
         Temp = Replace(Temp, "0", "") 'Remove 0's
         a = New String("0"c, CInt(Pad))
         Temp = Temp + a
-        Temp = Mid(Temp, 1, CInt(Pad)) 'Truncate
-        Temp = Mid(Temp, 2) 'Shift one place left
+        Temp = Mid(Temp, 1, CInt(Pad) - 1) 'Truncate
         Temp = First & Temp
         jmwSoundEx = Temp
     End Function

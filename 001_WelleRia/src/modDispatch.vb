@@ -515,7 +515,7 @@ Module modDispatch
 									ExcelViewSettings.xlToggleFormulas()
 									Exit Sub
 								Case "Freeze"
-									xlFreezeColumnNames(False)
+									xlFreezeColumnNames(Not AddinModule.ExcelApp.ActiveWindow.FreezePanes)
 									Exit Sub
 								Case "FormulasToValues"
 									ExcelCellConversion.xlFormulasToValues()

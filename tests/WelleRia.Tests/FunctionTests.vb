@@ -20,6 +20,7 @@ Public Class FunctionTests
         ExcelFixture.OnUi(Sub() cell = ws.Range("A1"))
         Assert.Equal("R163", CallOnUi("adSoundEx", "Robert"))
         Assert.Equal("R163", CallOnUi("adSoundEx", cell))
+        Assert.Equal("A261", CallOnUi("adSoundEx", "Ashcraft"))
         Assert.Equal(6, CInt(CallOnUi("adSumDigits", "A1b2c3")))
         Assert.Equal(0, CInt(CallOnUi("adSumDigits", cell)))
         Assert.Equal(3, CInt(CallOnUi("adFuzzyMatch", "kitten", "Sitting!")))

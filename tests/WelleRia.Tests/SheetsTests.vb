@@ -191,6 +191,49 @@ Public Class SheetsTests
         Assert.Equal({"Name,Amount,OriginalRow", "b,5,3", "d,7,5"}, Lines("Query From Sheet1"))
     End Sub
 
+    ''' <summary>With "all columns must match" off a row is kept when any column meets its own criteria,
+    ''' as a recorded macro replays them (Zero Value Items included).</summary>
+    <Fact>
+    Public Sub QueryByExampleWithAnyColumnMatchingKeepsTheRowsThatMeetOneColumnsCriteria()
+        ExcelFixture.NewBook({"Region", "Amount"}, {"East", 1}, {"West", 9}, {"North", 0}, {"East", 5}, {"South", 2}, {"West", 12})
+        Dim boxes As List(Of String) = RunForm("QBE", "", Sub(vba, frm)
+                                                              frm.Initializing = True
+                                                              Ctl(frm, "chkFieldAnd").Checked = False
+                                                              Dim qbe As Object = vba.QBE
+                                                              qbe.Column = 1
+                                                              qbe.bUsed = True
+                                                              qbe.Band = False
+                                                              qbe.bItemsEQ = True
+                                                              qbe.ItemsEQ = "East"
+                                                              qbe.bItemsGE = False
+                                                              qbe.bItems0 = False
+                                                              qbe.SetColumn()
+                                                              qbe.Column = 2
+                                                              qbe.bItemsEQ = False
+                                                              qbe.bItemsGE = True
+                                                              qbe.ItemsGE = "8"
+                                                              qbe.bItems0 = True
+                                                              qbe.SetColumn()
+                                                              vba.ResetCheckList("lstColumns")
+                                                              vba.CheckListItem("lstColumns", "Amount")
+                                                              vba.CheckListItem("lstColumns", "Region")
+                                                              frm.Initializing = False
+                                                          End Sub)
+        ' The session keeps the columns' criteria: none is left on for its next query.
+        ExcelFixture.OnUi(Sub()
+                              Dim qbe As Object = ExcelFixture.Vba().QBE
+                              qbe.bItemsEQ = False
+                              qbe.bItemsGE = False
+                              qbe.bItems0 = False
+                              For Each c As Integer In {1, 2}
+                                  qbe.Column = c
+                                  qbe.SetColumn()
+                              Next
+                          End Sub)
+        Assert.Empty(boxes)
+        Assert.Equal({"Region,Amount,OriginalRow", "East,1,2", "West,9,3", "North,0,4", "East,5,5", "West,12,7"}, Lines("Query From Sheet1"))
+    End Sub
+
     <Fact>
     Public Sub SplitSheetByGroupPutsEachGroupOnASheetOfItsOwnOrSeparatesThemWithBlankRows()
         ExcelFixture.NewBook({"Region", "Amount"}, {"North", 1}, {"South", 2}, {"North", 3})
@@ -248,6 +291,20 @@ Public Class SheetsTests
                               Assert.True(ExcelFixture.Session.Xl.ActiveWindow.FreezePanes)
                               Assert.Equal(1, ExcelFixture.Session.Xl.ActiveWindow.SplitRow)
                           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FreezeFreezesTheColumnNamesThenUnfreezesThem()
+        ExcelFixture.NewBook({"Name"}, {"a"})
+        Dim frozen As New List(Of Boolean)
+        ExcelFixture.OnUi(Sub()
+                              Dim dispatch As MethodInfo = GetType(WelleRia.AddinModule).Assembly.GetType("WelleRia.modDispatch").GetMethod("xlAddinDispatch")
+                              For i As Integer = 1 To 2
+                                  dispatch.Invoke(Nothing, {"Freeze", "", True, False})
+                                  frozen.Add(ExcelFixture.Session.Xl.ActiveWindow.FreezePanes)
+                              Next
+                          End Sub)
+        Assert.Equal({True, False}, frozen)
     End Sub
 
     <Fact>

@@ -117,9 +117,12 @@ Public Class WorkbooksTests
                               For Each name As String In {"one.xlsx", "two.xlsx"}
                                   Dim wb As Excel.Workbook = ExcelFixture.Session.Xl.Workbooks.Add()
                                   wb.Worksheets(1).Range("A1:B3").Value = 7
+                                  If name = "two.xlsx" Then wb.Worksheets.Add(After:=wb.Worksheets(1)).Range("A1").Value = 1
                                   wb.SaveAs(IO.Path.Combine(folder, name))
-                                  wb.Close(False)
+                                  If name = "one.xlsx" Then wb.Close(False)
                               Next
+                              ' two.xlsx stays open while another book is active.
+                              ExcelFixture.Session.Xl.Workbooks.Add()
                               ExcelFixture.Session.ClickRibbon("adIndexWorkbooks")
                               Dim frm As Form = OpenForm("frmIndexWorkbooks")
                               Ctl(frm, "txtPath").Text = folder
@@ -129,10 +132,15 @@ Public Class WorkbooksTests
                           End Sub)
         spy.Join()
         Assert.True(statusShown)
-        Dim rows As List(Of String()) = ExcelFixture.SheetRows("Workbook Index")
-        Assert.Equal({"one.xlsx", "two.xlsx"}, rows.Skip(1).Take(2).Select(Function(r) r(0)).OrderBy(Function(n) n))
-        Assert.All(rows.Skip(1).Take(2), Sub(r) Assert.Equal({"3", "2", "6"}, r.Skip(4).Take(3)))
+        ' The index sheet made now (the index workbook may hold one from an earlier run).
+        Dim index As Excel.Worksheet = Nothing
+        ExcelFixture.OnUi(Sub() index = ExcelFixture.Session.Xl.ActiveSheet)
+        Dim rows As List(Of String()) = ExcelFixture.Rows(index)
+        Assert.Equal({"one.xlsx,Sheet1,3,2,6", "two.xlsx,Sheet1,3,2,6", "two.xlsx,Sheet2,1,1,1"},
+                     rows.Skip(1).Take(3).Select(Function(r) String.Join(",", {r(0), r(2)}.Concat(r.Skip(4).Take(3)))).OrderBy(Function(l) l))
         ExcelFixture.OnUi(Sub()
+                              Assert.Contains("# Rows = 7" & vbLf & "# Columns = 5" & vbLf & "# Cells = 13", index.Range("A1").Comment.Text())
+                              ExcelFixture.Session.Xl.Workbooks("two.xlsx").Close(False)
                               ExcelFixture.Session.Xl.Workbooks.Add()
                               ExcelFixture.Session.ClickRibbon("adOpenWorkBooksIndex")
                               Assert.Equal("WRIndex.xlsx", ExcelFixture.Session.Xl.ActiveWorkbook.Name)
@@ -283,11 +291,14 @@ Public Class WorkbooksTests
                               Dim setOptions = Sub(logging As Boolean, maxShortcuts As String, maxRows As String)
                                                    ExcelFixture.Session.ClickRibbon("adOptions")
                                                    Dim frm As Form = OpenForm("frmOptions")
+                                                   Assert.True(Ctl(frm, "chkDblClickTags").Checked)
                                                    Ctl(frm, "chkCommentLogging").Checked = logging
                                                    Ctl(frm, "txtMaxWorksheetShortcuts").Text = maxShortcuts
                                                    Ctl(frm, "txtMaxRowsForQuickStats").Text = maxRows
                                                    Ctl(frm, "cmdDone").PerformClick()
                                                End Sub
+                              ' Unset, double-click tagging is on, as the double-click handler reads it, and Options shows it on.
+                              Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\WelleRia\WelleRia\Settings").DeleteValue("DoubleClickTags", False)
                               setOptions(True, "7", "250")
                               Try
                                   ' The start reads them again, as when Excel is started anew.
