@@ -104,19 +104,23 @@ Public Class MessageBoxAnswerer
         Dim textField As FieldInfo = GetType(MessageBox).GetNestedType("MessageBoxForm", BindingFlags.NonPublic).GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
         watcher = New Threading.Thread(Sub()
                                            While Not stopping
-                                               For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                                   ' The add-in's own box (jwMsgBox) is frmMsgBox, its text in Label1.
-                                                   If (f.GetType().Name = "MessageBoxForm" OrElse f.Name = "frmMsgBox") AndAlso f.Visible Then
-                                                       SyncLock Texts
-                                                           Texts.Add(If(f.Name = "frmMsgBox", f.Controls.Find("Label1", True)(0).Text, CStr(textField.GetValue(f))))
-                                                       End SyncLock
-                                                       f.BeginInvoke(New MethodInvoker(AddressOf f.Close))
-                                                       Threading.Thread.Sleep(200)
-                                                   ElseIf dialogName IsNot Nothing AndAlso f.Name = dialogName AndAlso f.Visible Then
-                                                       f.BeginInvoke(New MethodInvoker(Sub() answer(f)))
-                                                       Threading.Thread.Sleep(200)
-                                                   End If
-                                               Next
+                                               ' A form that opens or closes while the list is read makes the read throw: read it again.
+                                               Try
+                                                   For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                                       ' The add-in's own box (jwMsgBox) is frmMsgBox, its text in Label1.
+                                                       If (f.GetType().Name = "MessageBoxForm" OrElse f.Name = "frmMsgBox") AndAlso f.Visible Then
+                                                           SyncLock Texts
+                                                               Texts.Add(If(f.Name = "frmMsgBox", f.Controls.Find("Label1", True)(0).Text, CStr(textField.GetValue(f))))
+                                                           End SyncLock
+                                                           f.BeginInvoke(New MethodInvoker(AddressOf f.Close))
+                                                           Threading.Thread.Sleep(200)
+                                                       ElseIf dialogName IsNot Nothing AndAlso f.Name = dialogName AndAlso f.Visible Then
+                                                           f.BeginInvoke(New MethodInvoker(Sub() answer(f)))
+                                                           Threading.Thread.Sleep(200)
+                                                       End If
+                                                   Next
+                                               Catch ex As Exception When TypeOf ex Is InvalidOperationException OrElse TypeOf ex Is ObjectDisposedException
+                                               End Try
                                                Threading.Thread.Sleep(50)
                                            End While
                                        End Sub)
