@@ -87,7 +87,7 @@ Friend Class frmBrowseDB
         Call SaveFormPosition(Me, True)
     End Sub
 
-    Private Sub frmBrowseDatabase_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub frmBrowseDatabase_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize, Me.Shown
         ' The tables box takes whatever height the two fixed boxes leave. For example, with a
         ' client height of 495, options 211, buttons 60 and Top 12: 495 - 211 - 60 - 18 = 206.
         GroupBoxTables.Height = Me.ClientSize.Height - GroupBoxOptions.Height - GroupBoxButtons.Height - GroupBoxTables.Top * 1.5

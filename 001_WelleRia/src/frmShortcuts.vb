@@ -59,7 +59,7 @@ Friend Class frmShortcuts
         ImInitialized = False
     End Sub
 
-    Private Sub frmShortcuts_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub frmShortcuts_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize, Me.Shown
         '
         ' If form shrunk to zero - bail
         '
