@@ -100,7 +100,7 @@ Friend Class frmBrowseDBSchema
         SaveFormPosition(Me, False)
     End Sub
 
-    Private Sub frmBrowseDBSchema_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+    Private Sub frmBrowseDBSchema_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize, MyBase.Shown
         ' Keeps the left margin on both sides of the buttons; at 711 wide with 111-wide buttons
         ' and left 10, width is 711-111-30=570.
         Me.GroupBoxSchema.Width = Me.ClientSize.Width - GroupBoxButtons.Width - Me.GroupBoxSchema.Left * 3

@@ -215,7 +215,7 @@ Friend Class frmExtensions
         mnuMoveExtension.Enabled = IsNodeExtension(oNode) And InStr(1, oNode.Name, "!", vbTextCompare) = 0
     End Sub
 
-    Private Sub frmExtensions_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub frmExtensions_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize, Me.Shown
 
         ' Shrinking the form far enough gives negative sizes, and those errors are ignored.
         On Error Resume Next

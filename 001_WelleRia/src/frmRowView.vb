@@ -84,7 +84,7 @@ Public Class frmRowView
         AlwaysOnTop(Me, chkAlwaysOnTop.Checked)
     End Sub
 
-    Private Sub frmRowView_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub frmRowView_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize, Me.Shown
         If Me.WindowState = System.Windows.Forms.FormWindowState.Minimized Then Exit Sub
         If Me.ClientSize.Height <= 80 Then Exit Sub
         If Me.ClientSize.Width <= MaxAddressColumnWidth Then Exit Sub

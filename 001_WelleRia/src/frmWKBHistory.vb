@@ -620,7 +620,7 @@ nextI:
     End Sub
 
 
-    Private Sub frmWKBHistory_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub frmWKBHistory_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize, Me.Shown
 
         ' Skipped when minimized or very small so the computed sizes cannot go negative.
         If Me.WindowState = FormWindowState.Minimized Then Exit Sub
