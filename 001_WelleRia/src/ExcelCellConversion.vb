@@ -71,13 +71,13 @@ Module ExcelCellConversion
 
         '  get row and col count
         nRows = rSelected.Rows.Count
-        ' The loop is capped at the used range's row and column counts so a whole-column selection
+        ' The loop is capped at the used range's last row and column so a whole-column selection
         ' is not walked to the last row of the sheet; cells past the cap are written back
         ' unchanged.
-        If nRows > ExcelApp.ActiveSheet.UsedRange.Rows.Count Then nRows = ExcelApp.ActiveSheet.UsedRange.Rows.Count
+        If nRows > ExcelApp.ActiveSheet.UsedRange.Row + ExcelApp.ActiveSheet.UsedRange.Rows.Count - rSelected.Row Then nRows = ExcelApp.ActiveSheet.UsedRange.Row + ExcelApp.ActiveSheet.UsedRange.Rows.Count - rSelected.Row
 
         nCols = rSelected.Columns.Count
-        If nCols > ExcelApp.ActiveSheet.UsedRange.Columns.Count Then nCols = ExcelApp.ActiveSheet.UsedRange.Columns.Count
+        If nCols > ExcelApp.ActiveSheet.UsedRange.Column + ExcelApp.ActiveSheet.UsedRange.Columns.Count - rSelected.Column Then nCols = ExcelApp.ActiveSheet.UsedRange.Column + ExcelApp.ActiveSheet.UsedRange.Columns.Count - rSelected.Column
 
         Call UpdateStatusPC(aaMsg(2602, "Converting...", False), -1, -1, "")
         Err.Clear()
@@ -156,10 +156,10 @@ Module ExcelCellConversion
         rSelected = ExcelApp.Selection
 
         nRows = rSelected.Rows.Count
-        If nRows > ExcelApp.ActiveSheet.UsedRange.Rows.Count Then nRows = ExcelApp.ActiveSheet.UsedRange.Rows.Count
+        If nRows > ExcelApp.ActiveSheet.UsedRange.Row + ExcelApp.ActiveSheet.UsedRange.Rows.Count - rSelected.Row Then nRows = ExcelApp.ActiveSheet.UsedRange.Row + ExcelApp.ActiveSheet.UsedRange.Rows.Count - rSelected.Row
 
         nCols = rSelected.Columns.Count
-        If nCols > ExcelApp.ActiveSheet.UsedRange.Columns.Count Then nCols = ExcelApp.ActiveSheet.UsedRange.Columns.Count
+        If nCols > ExcelApp.ActiveSheet.UsedRange.Column + ExcelApp.ActiveSheet.UsedRange.Columns.Count - rSelected.Column Then nCols = ExcelApp.ActiveSheet.UsedRange.Column + ExcelApp.ActiveSheet.UsedRange.Columns.Count - rSelected.Column
 
         '  copy to data into the cell array
         v = xlCreateRangeArray(2, 0)
@@ -230,6 +230,9 @@ Module ExcelCellConversion
                     aFormats(0) = "Mdy"
                     aFormats(1) = "M" & dSep & "d" & dSep & "y"
             End Select
+            ReDim Preserve aFormats(3)
+            aFormats(2) = aFormats(0).Replace("y", "yyyy")
+            aFormats(3) = aFormats(1).Replace("y", "yyyy")
 
             For row As Integer = 1 To nRows
                 For col As Integer = 1 To nCols
@@ -305,10 +308,10 @@ Module ExcelCellConversion
         nRows = rSelected.Rows.Count
 
         nRows = rSelected.Rows.Count
-        If nRows > ExcelApp.ActiveSheet.UsedRange.Rows.Count Then nRows = ExcelApp.ActiveSheet.UsedRange.Rows.Count
+        If nRows > ExcelApp.ActiveSheet.UsedRange.Row + ExcelApp.ActiveSheet.UsedRange.Rows.Count - rSelected.Row Then nRows = ExcelApp.ActiveSheet.UsedRange.Row + ExcelApp.ActiveSheet.UsedRange.Rows.Count - rSelected.Row
 
         nCols = rSelected.Columns.Count
-        If nCols > ExcelApp.ActiveSheet.UsedRange.Columns.Count Then nCols = ExcelApp.ActiveSheet.UsedRange.Columns.Count
+        If nCols > ExcelApp.ActiveSheet.UsedRange.Column + ExcelApp.ActiveSheet.UsedRange.Columns.Count - rSelected.Column Then nCols = ExcelApp.ActiveSheet.UsedRange.Column + ExcelApp.ActiveSheet.UsedRange.Columns.Count - rSelected.Column
 
         Call UpdateStatusPC(aaMsg(2602, "Converting...", False), -1, -1, "")
         'convert data in cell array
@@ -319,13 +322,17 @@ Module ExcelCellConversion
             For col As Integer = 1 To nCols
                 ' Assigning to a Double forces the conversion; text that cannot be read raises an
                 ' error and the cell keeps its value. An empty cell reads as Nothing, which
-                ' converts to 0, so blank cells inside the loop area come back as 0.
+                ' converts to 0, so blank cells are left as they are.
                 d = v(row, col)
                 If Err.Number = 0 Then
-                    v(row, col) = d
+                    If v(row, col) IsNot Nothing Then v(row, col) = d
                 Else
                     ' A one-cell selection holds a single value, which is converted in place.
-                    If nRows = 1 And nCols = 1 Then d = v : v = d
+                    If nRows = 1 And nCols = 1 Then
+                        Err.Clear()
+                        d = v
+                        If Err.Number = 0 AndAlso v IsNot Nothing Then v = d
+                    End If
                     Err.Clear()
                 End If
             Next
@@ -372,10 +379,10 @@ Module ExcelCellConversion
         End If
         '  get col and row count
         nRows = rSelected.Rows.Count
-        If nRows > ExcelApp.ActiveSheet.UsedRange.Rows.Count Then nRows = ExcelApp.ActiveSheet.UsedRange.Rows.Count
+        If nRows > ExcelApp.ActiveSheet.UsedRange.Row + ExcelApp.ActiveSheet.UsedRange.Rows.Count - rSelected.Row Then nRows = ExcelApp.ActiveSheet.UsedRange.Row + ExcelApp.ActiveSheet.UsedRange.Rows.Count - rSelected.Row
 
         nCols = rSelected.Columns.Count
-        If nCols > ExcelApp.ActiveSheet.UsedRange.Columns.Count Then nCols = ExcelApp.ActiveSheet.UsedRange.Columns.Count
+        If nCols > ExcelApp.ActiveSheet.UsedRange.Column + ExcelApp.ActiveSheet.UsedRange.Columns.Count - rSelected.Column Then nCols = ExcelApp.ActiveSheet.UsedRange.Column + ExcelApp.ActiveSheet.UsedRange.Columns.Count - rSelected.Column
 
         'update status bar
         Call UpdateStatusPC(aaMsg(2602, "Converting...", False), -1, -1, "")
@@ -529,10 +536,10 @@ Module ExcelCellConversion
         Dim ws As New clsWksFilterSave
 
         sel = ExcelApp.Selection
-        ' A selection that starts beyond the used range's row or column count is left untouched,
+        ' A selection that starts beyond the used range's last row or column is left untouched,
         ' with no message.
-        If sel.Row > ExcelApp.ActiveSheet.UsedRange.Rows.Count _
-        Or sel.Column > ExcelApp.ActiveSheet.UsedRange.Columns.Count Then Return
+        If sel.Row > ExcelApp.ActiveSheet.UsedRange.Row + ExcelApp.ActiveSheet.UsedRange.Rows.Count - 1 _
+        Or sel.Column > ExcelApp.ActiveSheet.UsedRange.Column + ExcelApp.ActiveSheet.UsedRange.Columns.Count - 1 Then ws.RestoreFilters() : Return
 
         On Error Resume Next
         'copy formulas to variable
@@ -545,10 +552,10 @@ Module ExcelCellConversion
 
         '  get col and row count
         nRows = sel.Rows.Count
-        If nRows > ExcelApp.ActiveSheet.UsedRange.Rows.Count Then nRows = ExcelApp.ActiveSheet.UsedRange.Rows.Count
+        If nRows > ExcelApp.ActiveSheet.UsedRange.Row + ExcelApp.ActiveSheet.UsedRange.Rows.Count - sel.Row Then nRows = ExcelApp.ActiveSheet.UsedRange.Row + ExcelApp.ActiveSheet.UsedRange.Rows.Count - sel.Row
 
         nCols = sel.Columns.Count
-        If nCols > ExcelApp.ActiveSheet.UsedRange.Columns.Count Then nCols = ExcelApp.ActiveSheet.UsedRange.Columns.Count
+        If nCols > ExcelApp.ActiveSheet.UsedRange.Column + ExcelApp.ActiveSheet.UsedRange.Columns.Count - sel.Column Then nCols = ExcelApp.ActiveSheet.UsedRange.Column + ExcelApp.ActiveSheet.UsedRange.Columns.Count - sel.Column
 
         Call UpdateStatusPC(aaMsg(2602, "Converting...", False), -1, -1, "")
 
@@ -647,10 +654,10 @@ Module ExcelCellConversion
         End If
         '  get col and row count
         nRows = sel.Rows.Count
-        If nRows > ExcelApp.ActiveSheet.UsedRange.Rows.Count Then nRows = ExcelApp.ActiveSheet.UsedRange.Rows.Count
+        If nRows > ExcelApp.ActiveSheet.UsedRange.Row + ExcelApp.ActiveSheet.UsedRange.Rows.Count - sel.Row Then nRows = ExcelApp.ActiveSheet.UsedRange.Row + ExcelApp.ActiveSheet.UsedRange.Rows.Count - sel.Row
 
         nCols = sel.Columns.Count
-        If nCols > ExcelApp.ActiveSheet.UsedRange.Columns.Count Then nCols = ExcelApp.ActiveSheet.UsedRange.Columns.Count
+        If nCols > ExcelApp.ActiveSheet.UsedRange.Column + ExcelApp.ActiveSheet.UsedRange.Columns.Count - sel.Column Then nCols = ExcelApp.ActiveSheet.UsedRange.Column + ExcelApp.ActiveSheet.UsedRange.Columns.Count - sel.Column
 
         Call UpdateStatusPC(aaMsg(2602, "Converting...", False), -1, -1, "")
         'clean data in cell array
@@ -729,10 +736,10 @@ Module ExcelCellConversion
         End If
         '  get col and row count
         nRows = rSelected.Rows.Count
-        If nRows > ExcelApp.ActiveSheet.UsedRange.Rows.Count Then nRows = ExcelApp.ActiveSheet.UsedRange.Rows.Count
+        If nRows > ExcelApp.ActiveSheet.UsedRange.Row + ExcelApp.ActiveSheet.UsedRange.Rows.Count - rSelected.Row Then nRows = ExcelApp.ActiveSheet.UsedRange.Row + ExcelApp.ActiveSheet.UsedRange.Rows.Count - rSelected.Row
 
         nCols = rSelected.Columns.Count
-        If nCols > ExcelApp.ActiveSheet.UsedRange.Columns.Count Then nCols = ExcelApp.ActiveSheet.UsedRange.Columns.Count
+        If nCols > ExcelApp.ActiveSheet.UsedRange.Column + ExcelApp.ActiveSheet.UsedRange.Columns.Count - rSelected.Column Then nCols = ExcelApp.ActiveSheet.UsedRange.Column + ExcelApp.ActiveSheet.UsedRange.Columns.Count - rSelected.Column
 
         Call UpdateStatusPC(aaMsg(2602, "Converting...", False), -1, -1, "")
         'clean data in cell array
