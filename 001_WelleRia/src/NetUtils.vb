@@ -5,6 +5,7 @@ Module NetUtils
     ''' Shared by every call, so only one download at a time can be tracked.
     ''' </summary>
     Private bWebClientDownloading As Boolean = False
+    Private bWebClientFailed As Boolean = False
 
     Public Function GetWebFile(url As String, localFile As String) As Boolean
         Dim cancel As Boolean = False
@@ -16,6 +17,7 @@ Module NetUtils
             AddHandler client.DownloadFileCompleted, AddressOf GetWebFile_DownloadFileCompleted
             AddHandler client.DownloadProgressChanged, AddressOf GetWebFile_DownloadProgressChanged
             bWebClientDownloading = True
+            bWebClientFailed = False
             client.DownloadFileAsync(New Uri(url), localFile)
 
             ' Polls every 100 ms and pumps messages so the progress and completed handlers can
@@ -25,12 +27,14 @@ Module NetUtils
                 adDoEvents(-1)
                 If bStatusCancel() Then
                     cancel = True
+                    client.CancelAsync()
+                    bWebClientDownloading = False
                     Exit While
                 End If
             End While
 
-            ' True unless the user cancelled or starting the download threw.
-            If Not cancel Then
+            ' True unless the user cancelled, the download reported an error, or starting the download threw.
+            If Not cancel AndAlso Not bWebClientFailed Then
                 bSuccess = True
             End If
         Catch ex As Exception
@@ -42,6 +46,8 @@ Module NetUtils
     End Function
 
     Private Sub GetWebFile_DownloadFileCompleted(sender As Object, e As Object)
+        Dim args As System.ComponentModel.AsyncCompletedEventArgs = TryCast(e, System.ComponentModel.AsyncCompletedEventArgs)
+        bWebClientFailed = args IsNot Nothing AndAlso args.Error IsNot Nothing
         UpdateStatusProgressBar(100)
         bWebClientDownloading = False
     End Sub
@@ -55,9 +61,9 @@ Module NetUtils
 
         DebugPrint("GetWebPage " & url)
         Try
-            Dim client As New System.Net.WebClient()
-            Dim stream As System.IO.Stream = client.OpenRead(url)
-            Dim streamReader As New System.IO.StreamReader(stream)
+            Using client As New System.Net.WebClient(),
+                stream As System.IO.Stream = client.OpenRead(url),
+                streamReader As New System.IO.StreamReader(stream)
             Dim strData As String = ""
             Dim sWholeFile As String = ""
 
@@ -73,6 +79,7 @@ Module NetUtils
                 sWholeFile &= strData & vbCrLf
             End While
             sRC = sWholeFile
+            End Using
         Catch ex As Exception
             jwMsgBox("Error: " & ex.Message, True)
             DebugPrint("Error: " & ex.Message)
