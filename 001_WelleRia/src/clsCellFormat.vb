@@ -113,8 +113,8 @@ Class clsCellFormat
             For i = 1 To 4
                 Range.Borders(i).ColorIndex = BorderColorIndex(i)
                 Range.Borders(i).LineStyle = BorderLineStyle(i)
-                ' Weight is always set to 1 here.
-                Range.Borders(i).Weight = 1
+                ' Weight is set from the stored value.
+                Range.Borders(i).Weight = BorderWeight(i)
             Next i
         End If
         If bFont = True Then
@@ -140,7 +140,7 @@ Class clsCellFormat
             Range.ShrinkToFit = ShrinkToFit
             Range.WrapText = WrapText
             ' Sets the height of every row the range touches.
-            Range.RowHeight = RowHeight
+            If Not IsDBNull(RowHeight) Then Range.RowHeight = RowHeight
         End If
         On Error GoTo 0
     End Sub
@@ -199,10 +199,9 @@ Class clsCellFormat
     End Sub
 
     ''' <summary>
-    ''' The tag line is read and discarded without being checked. After the first read, nothing sets
-    ''' the result back to False. Past the end of the stream, ReadLine gives Nothing, which compares
-    ''' equal to "". Missing fields therefore load as 0, False or Nothing, and the function still
-    ''' returns True.
+    ''' The tag line is read and discarded without being checked. Past the end of the stream,
+    ''' ReadLine gives Nothing, which compares equal to "". Missing fields therefore load as 0, False
+    ''' or Nothing, and the function returns False.
     ''' </summary>
     Function LoadFromFile(ByVal oFh As IO.StreamReader) As Boolean
         LoadFromFile = False
@@ -210,7 +209,7 @@ Class clsCellFormat
         On Error Resume Next
         Dim sLine As String
         sLine = oFh.ReadLine
-        If Err.Number <> 0 Then
+        If Err.Number <> 0 Or sLine Is Nothing Then
             Return LoadFromFile
         End If
 
@@ -254,7 +253,15 @@ Class clsCellFormat
         ShrinkToFit = LineInputBool(oFh)
         VerticalAlignment = LineInputValue(oFh)
         WrapText = LineInputBool(oFh)
-        RowHeight = LineInputValue(oFh)
+        sLine = oFh.ReadLine
+        If sLine Is Nothing Then
+            Return LoadFromFile
+        End If
+        If sLine = "Null" Or sLine = "" Then
+            RowHeight = DBNull.Value
+        Else
+            RowHeight = jwVal(sLine)
+        End If
 
         LoadFromFile = True
         Return LoadFromFile
