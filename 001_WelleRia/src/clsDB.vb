@@ -230,6 +230,10 @@ Friend Class clsDB
                     oDBI = New clsDBIAccess(oOleDbConnection)
                 End If
 
+            Else
+                oOleDbConnection.Close()
+                oConn = Nothing
+                Return b
             End If
             b = True
 
@@ -367,6 +371,7 @@ Friend Class clsDB
             Dim key As RegistryKey
             key = Registry.LocalMachine.OpenSubKey("software\odbc\odbc.ini\odbc data sources")
             akeyNames = key.GetValueNames()
+            key.Close()
         Catch ex As Exception
 
         End Try
@@ -382,6 +387,7 @@ Friend Class clsDB
             Dim key As RegistryKey
             key = Registry.CurrentUser.OpenSubKey("software\odbc\odbc.ini\odbc data sources")
             akeyNames = key.GetValueNames()
+            key.Close()
         Catch ex As Exception
 
         End Try
@@ -402,6 +408,9 @@ Friend Class clsDB
         Dim r As DataRow
 
         t = Me.GetSchema("Columns", fName)
+        If (t Is Nothing) Then
+            Return fNames
+        End If
 
         nFields = t.Rows.Count
         ' The result is 1-based like Tables. A table with no columns yields a single empty slot at

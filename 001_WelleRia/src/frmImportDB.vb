@@ -367,6 +367,7 @@ GetNextTable:
         End If
         sTableName = RemoveTableDescriptionFromName(lstTables.Text)
         colNames = Me.oDB.GetColumnNames(sTableName)
+        If colNames Is Nothing Then Exit Sub
         NCols = colNames.GetUpperBound(0)
         On Error Resume Next
         ' A lookup error leaves selCols as Nothing, so a new list is built for the table.
