@@ -131,7 +131,12 @@ Class clsDBIAccess
     ''' There is no Try here, so errors reach the caller, which records them.
     ''' </summary>
     Function GetSchema(Optional ByVal schCollectionName As String = Nothing) As DataTable Implements clsDBI.GetSchema
-        Dim dt As DataTable = oConn.GetSchema(schCollectionName)
+        Dim dt As DataTable
+        If schCollectionName Is Nothing Then
+            dt = oConn.GetSchema()
+        Else
+            dt = oConn.GetSchema(schCollectionName)
+        End If
         Return dt
     End Function
 
@@ -215,7 +220,7 @@ Class clsDBIExcel
     End Function
 
     Function GetSchema(Optional ByVal schCollectionName As String = Nothing) As DataTable Implements clsDBI.GetSchema
-        Dim dt As DataTable = oConn.GetSchema(schCollectionName)
+        Dim dt As DataTable = If(schCollectionName Is Nothing, oConn.GetSchema(), oConn.GetSchema(schCollectionName))
         Return dt
     End Function
 
@@ -305,7 +310,7 @@ Class clsDBIExcelOdbc
     End Function
 
     Function GetSchema(Optional ByVal schCollectionName As String = Nothing) As DataTable Implements clsDBI.GetSchema
-        Dim dt As DataTable = oConn.GetSchema(schCollectionName)
+        Dim dt As DataTable = If(schCollectionName Is Nothing, oConn.GetSchema(), oConn.GetSchema(schCollectionName))
         Return dt
     End Function
 
@@ -392,7 +397,7 @@ Class clsDBIAccessOdbc
     End Function
 
     Function GetSchema(Optional ByVal schCollectionName As String = Nothing) As DataTable Implements clsDBI.GetSchema
-        Dim dt As DataTable = oConn.GetSchema(schCollectionName)
+        Dim dt As DataTable = If(schCollectionName Is Nothing, oConn.GetSchema(), oConn.GetSchema(schCollectionName))
         Return dt
     End Function
 
