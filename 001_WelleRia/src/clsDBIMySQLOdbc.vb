@@ -8,7 +8,8 @@ Friend Class clsDBIMySQLOdbc
     Implements clsDBI
     Private oConn As OdbcConnection
     ''' <summary>
-    ''' Set by the last failing call. Successful calls leave it unchanged.
+    ''' Set by the last failing call. Successful calls leave it unchanged, except ExecSQLScalar,
+    ''' which clears it first.
     ''' </summary>
     Public LastException As System.Exception
 
@@ -77,6 +78,7 @@ Friend Class clsDBIMySQLOdbc
         Dim Result As Object = Nothing
 
         Try
+            LastException = Nothing
             Dim cmd As New OdbcCommand(sSQL, oConn)
             ' ExecuteScalar also yields Nothing for an empty result, so check LastException to
             ' tell a failure apart.
@@ -92,7 +94,8 @@ Friend Class clsDBIMySQLOdbc
     ''' Not wrapped in Try, so provider errors reach the caller.
     ''' </summary>
     Public Function GetSchema(Optional ByVal schCollectionName As String = Nothing) As DataTable Implements clsDBI.GetSchema
-        Dim dt As DataTable = oConn.GetSchema(schCollectionName)
+        Dim dt As DataTable
+        If schCollectionName Is Nothing Then dt = oConn.GetSchema() Else dt = oConn.GetSchema(schCollectionName)
         Return dt
     End Function
 
