@@ -74,6 +74,7 @@ Friend Class clsDBISQLServer
         Try
             Dim cmd As New OleDbCommand(sSQL, oConn)
             ' Nothing can also mean an empty result, so check LastException.
+            LastException = Nothing
             Result = cmd.ExecuteScalar
         Catch ex As System.Exception
             LastException = ex
@@ -83,7 +84,7 @@ Friend Class clsDBISQLServer
     End Function
 
     Public Function GetSchema(Optional ByVal schCollectionName As String = Nothing) As DataTable Implements clsDBI.GetSchema
-        Dim dt As DataTable = oConn.GetSchema(schCollectionName)
+        Dim dt As DataTable = If(schCollectionName Is Nothing, oConn.GetSchema(), oConn.GetSchema(schCollectionName))
         Return dt
     End Function
 
