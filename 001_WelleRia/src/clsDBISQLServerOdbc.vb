@@ -71,6 +71,7 @@ Friend Class clsDBISQLServerOdbc
         Dim Result As Object = Nothing
 
         Try
+            LastException = Nothing
             Dim cmd As New OdbcCommand(sSQL, oConn)
             ' An empty result also returns Nothing, so LastException tells the cases apart.
             Result = cmd.ExecuteScalar
@@ -83,7 +84,7 @@ Friend Class clsDBISQLServerOdbc
 
 
     Public Function GetSchema(Optional ByVal schCollectionName As String = Nothing) As DataTable Implements clsDBI.GetSchema
-        Dim dt As DataTable = oConn.GetSchema(schCollectionName)
+        Dim dt As DataTable = If(schCollectionName Is Nothing, oConn.GetSchema(), oConn.GetSchema(schCollectionName))
         Return dt
     End Function
 
