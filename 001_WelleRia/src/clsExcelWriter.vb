@@ -362,7 +362,7 @@ Friend Class clsExcelWriter
     End Sub
 
     Public Sub wksFinitEx()
-        Call Finish()
+        Call FinishEx()
         ' The warning appears only if rows were requested after the sheet filled.
         If wksFull And wksTruncCount > 0 Then
             Call jwMsgBox(aaMsg(2638, "Warning: ", False) & wksTruncCount & aaMsg(2639, " rows truncated", False), True)
