@@ -242,8 +242,6 @@ Class clsMRU
         Count = Items.Count
     End Function
     Function Add(ByVal mruItem) As Object
-        ' The list is full, so the last and oldest entry is dropped.
-        If Count() >= maxCount Then Items.Remove(Count())
         If Count() = 0 Then
             Items.Add(mruItem)
         Else
@@ -255,6 +253,8 @@ Class clsMRU
                     Exit For
                 End If
             Next
+            ' The list is full, so the last and oldest entry is dropped.
+            If Count() >= maxCount Then Items.Remove(Count())
             ' Collection.Add with a Before index needs an existing item, so an empty list takes a
             ' plain append.
             If Count() = 0 Then
