@@ -956,8 +956,10 @@ Friend Class clsMenu
 
     Sub RemoveButtonThatStartsWith(ByVal Caption As String)
         Dim mc As CommandBarControl
+        Dim idx As Integer
         Try
-            For Each mc In barRef.Controls
+            For idx = barRef.Controls.Count To 1 Step -1
+                mc = barRef.Controls.Item(idx)
                 ' The prefix match is case-sensitive.
                 If mc.Caption.StartsWith(Caption) Then
                     mc.Delete()
