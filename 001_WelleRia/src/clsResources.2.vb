@@ -142,7 +142,7 @@ Friend Class clsResourceVariables
         Key = "language" : Value = LanguageCode : Items.Add(Value, Key, Nothing, Nothing)
         Key = "ProductName" : Value = THISAPPFULL : Items.Add(Value, Key, Nothing, Nothing)
         Key = "ProductNameShort" : Value = THISAPP : Items.Add(Value, Key, Nothing, Nothing)
-        For i As Integer = 1 To iMax
+        For i As Integer = 1 To iMax + 1
             Key = "" : Value = ""
             s = aStr(i - 1).Trim
             If s <> "" And Not s.StartsWith(";") Then
@@ -227,7 +227,7 @@ Friend Class clsResourceVariables
         Dim sVarName As String
         Dim sValue As String
 
-        If Left(srcString, 1) = "%" And Right(srcString, 1) = "%" Then
+        If Left(srcString, 1) = "%" And Right(srcString, 1) = "%" And InStr(2, srcString, "%", vbTextCompare) = Len(srcString) Then
             sVarName = Mid(srcString, 2, Len(srcString) - 2)
             pSubstituteVariables = Items(sVarName)
         Else
