@@ -95,7 +95,7 @@ Friend Class clsResources
         Dim vr As clsResourceVariables
         Dim strProductCode As String
 
-        Dim ts As System.IO.StreamReader
+        Dim ts As System.IO.StreamReader = Nothing
 
         r = False
         ' Only the main file's name is remembered. Files loaded later leave sFileName unchanged.
@@ -127,6 +127,7 @@ Friend Class clsResources
             ts.Close()
             r = True
         Catch ex As Exception
+            If ts IsNot Nothing Then ts.Close()
             MsgBoxDebugPrint("Can't open language file: " & sFile & vbLf & ex.Message, MsgBoxStyle.Exclamation, Nothing)
         End Try
 
@@ -170,20 +171,23 @@ Friend Class clsResources
         On Error Resume Next
         Dim cb As CommandBar
         Dim bc As Object
+        Dim i As Integer
 
         ' Errors are skipped, so a control that is already gone or fails to delete does not stop
         ' the loop.
         For Each cb In AddinModule.ExcelApp.CommandBars
-            For Each bc In cb.Controls
+            For i = cb.Controls.Count To 1 Step -1
+                bc = cb.Controls.Item(i)
                 If InStr(1, bc.Tag, "WelleRia", CompareMethod.Text) > 0 Then
                     bc.Delete()
                 End If
-            Next bc
+            Next i
             If InStr(1, cb.Name, THISAPP, CompareMethod.Text) > 0 Then
                 cb.Delete()
             End If
         Next cb
 
+        Err.Clear()
         cb = AddinModule.ExcelApp.CommandBars.Item("Worksheet Menu Bar")
         ' This block runs only while Err.Number is 0. The captions with and without the "&"
         ' accelerator prefix are both deleted.
@@ -369,10 +373,10 @@ Friend Class clsResources
             c = c + 1
 
             For Each sh In WB.Worksheets
-                sSheet = sh.Name.Replace("&", "&amp;")
-                ' The label gets the sheet name with its ampersands removed, while the tag carries
-                ' the escaped name.
-                sName2 = sh.Name.Replace("&", "")
+                sSheet = sh.Name.Replace("&", "&amp;").Replace("""", "&quot;").Replace("<", "&lt;")
+                ' The label gets the sheet name with its ampersands removed and quotes and "<"
+                ' escaped, while the tag carries the escaped name.
+                sName2 = sh.Name.Replace("&", "").Replace("""", "&quot;").Replace("<", "&lt;")
 
                 If WB.ActiveSheet.name = sh.Name Then
                     image = "AcceptInvitation"
