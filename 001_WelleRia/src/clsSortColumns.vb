@@ -289,11 +289,11 @@ eh:
         Dim n As Integer, k As Integer, rng As String
         For k = 1 To nKeys
             rng = xlMakeColumnRange(oSchema.ColumnNumber(mKeyNames(k), True), 1, oSchema.nRows)
-            ' A one-column range gives a 1-based two-dimensional array, hence the second index of
-            ' 1.
+            ' A one-column range of several cells gives a 1-based two-dimensional array, hence the
+            ' second index of 1; a single cell gives its value alone.
             arr = oSchema.Sheet.Range(rng).Value
             For n = 1 To oSchema.nRows
-                cells(n, k) = arr(n, 1)
+                If IsArray(arr) Then cells(n, k) = arr(n, 1) Else cells(n, k) = arr
             Next n
         Next k
     End Sub
@@ -360,24 +360,29 @@ eh:
         ' The first part is read as the number of pairs, so the list must start with that count;
         ' KeyFieldValueList does not write one. The count must not exceed six.
         Count = CInt(jwVal(parts(0)))
-        For c = 1 To 6
-            mKeyNames(c) = ""
-            mKeyValues(c) = ""
-        Next c
+        Dim tNames(6) As String, tValues(6) As Object
         For c = 1 To Count
             s = parts(c)
             ' EXCEPTION:  several of the rawrecords (rowingids) may be modified to
             ' incorporate new field.  These fields probably don' exist in the dataset
             ' at this time (during a rebuild),
-            SplitNVP(s, "=", mKeyNames(c), mKeyValues(c))
-            mKeyNames(c) = AllTrim(mKeyNames(c))
+            SplitNVP(s, "=", tNames(c), tValues(c))
+            tNames(c) = AllTrim(tNames(c))
             ' load these values as KeyNames only if they really exist in this sheet
             ' since the rebuild just now, the rowingid may have negotiated additional
             ' columns (that were not there when the sorted rawrecord was recorded)
 
 
 
-            If oSchema.ColumnNumber(mKeyNames(c), True) <= 0 Then ParseKeyFieldValueList = 0 : Exit Function
+            If oSchema.ColumnNumber(tNames(c), True) <= 0 Then ParseKeyFieldValueList = 0 : Exit Function
+        Next c
+        For c = 1 To 6
+            mKeyNames(c) = ""
+            mKeyValues(c) = ""
+        Next c
+        For c = 1 To Count
+            mKeyNames(c) = tNames(c)
+            mKeyValues(c) = tValues(c)
         Next c
         nKeys = Count
         ParseKeyFieldValueList = Count
