@@ -142,23 +142,32 @@ Friend Class clsStratify
             ' With Resume Next, a failing statement is skipped and the next one runs. A row whose
             ' total cannot be added is still counted in its band.
             On Error Resume Next
+            i = -1
             i = StratifyItem(r)
-            BandData(i).vCount = BandData(i).vCount + 1
-            If TotalsColumn Then
-                BandData(i).vTotal = BandData(i).vTotal + cells(r, 1)
-                BandData(i).Stats.add(cells(r, 1))
+            If i >= 0 Then
+                BandData(i).vCount = BandData(i).vCount + 1
+                If TotalsColumn Then
+                    BandData(i).vTotal = BandData(i).vTotal + cells(r, 1)
+                    BandData(i).Stats.add(cells(r, 1))
 
-                BandData(nBands + 2).vCount = BandData(nBands + 2).vCount + 1
-                BandData(nBands + 2).vTotal = BandData(nBands + 2).vTotal + cells(r, 1)
-                BandData(nBands + 2).Stats.add(cells(r, 1))
-                totals = totals + cells(r, 1)
+                    BandData(nBands + 2).vCount = BandData(nBands + 2).vCount + 1
+                    BandData(nBands + 2).vTotal = BandData(nBands + 2).vTotal + cells(r, 1)
+                    BandData(nBands + 2).Stats.add(cells(r, 1))
+                    totals = totals + cells(r, 1)
+                End If
             End If
 
             On Error GoTo 0
 
             ' This writes the band index (0 to nBands + 1) into the column to the right of the key
             ' column, replacing its contents.
-            If bAddStrata Then strataCol(r, 1) = i
+            If bAddStrata Then
+                If i >= 0 Then
+                    strataCol(r, 1) = i
+                Else
+                    strataCol(r, 1) = ""
+                End If
+            End If
 
             If bUI Then
                 If r Mod modRegistryUtils.xlaStatusFrequency(Schema.endRow) = 0 Then modStatus.UpdateStatusPC(aaMsg(2698, "Stratifying", False), r, Schema.endRow, "")
@@ -376,7 +385,7 @@ Friend Class clsStratify
         StratifiedCells(1, 2) = aaMsg(2700, "StratumUpper", False)
         StratifiedCells(1, 3) = aaMsg(2701, "StratumCount", False)
         StratifiedCells(1, 4) = aaMsg(2702, "StratumCountPercent", False)
-        StratifiedCells(1, 5) = aaMsg(2703, "StratumTotal.", False) & ColumnName
+        StratifiedCells(1, 5) = aaMsg(2703, "StratumTotal.", False) & TotalsColumnName
         StratifiedCells(1, 6) = aaMsg(2704, "StratumPercent", False)
         StratifiedCells(nBands + 4, 1) = ""
         StratifiedCells(nBands + 4, 2) = aaMsg(1803, "Totals", False)
