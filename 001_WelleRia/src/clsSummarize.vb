@@ -239,6 +239,7 @@ Friend Class clsSummarize
                 End If
 				' Cancelling returns False before anything is written to the output sheet.
 				If bStatusCancel() Then
+                    xlDeleteSheet(ws)
                     Summarize = False
                     Exit Function
                 End If
@@ -354,6 +355,7 @@ Friend Class clsSummarize
                 If StartRow Mod xlaStatusFrequency(nSummedRows) = 0 Then
                     UpdateStatusPC(aaMsg(1978, "Generating Output Sheet", False), r, nrows, "")
                     If bStatusCancel() Then
+                        xlDeleteSheet(ws)
                         Summarize = False
                         Exit Function
                     End If
@@ -432,7 +434,7 @@ Friend Class clsSummarize
             If Not bCountFirst Then
                 cTemp = cTemp + 1
             End If
-            For c = 1 To nStats * 2
+            For c = 1 To nStatCols
                 cTemp = cTemp + 1
                 OutputSheet.Range(xlMakeColumnRange(cTemp, OutputStartRow + 1, OutputStartRow + nTotalColumns)).NumberFormat = _
                         xlLocaleFormat("#,##0.00")
@@ -616,7 +618,7 @@ Friend Class clsSummarize
             Totals.Add(nKeyPrimary + c)
         Next c
 
-        Totals.Add(c)
+        Totals.Add(nKeyPrimary + c)
         Merge = True
     End Function
 
