@@ -320,7 +320,12 @@ Class clsWorksheet
 
         ContainsColumn = 0
         ' With a single column HeaderCells is a scalar, not an array, so indexing it would fail.
-        If nCols() < 2 Then Exit Function
+        If nCols() < 2 Then
+            If nCols() = 1 Then
+                If HeaderCells = fnd Then ContainsColumn = 1
+            End If
+            Exit Function
+        End If
 
         ' Searches right to left, so with duplicate headers the rightmost column wins. Returns 0
         ' when no header matches.
@@ -445,10 +450,10 @@ Class clsWorksheet
             For c = sC1 To sC2
                 ' Dates below row 1 are returned as formatted values. Row 1 passes through
                 ' unchanged.
-                If R > 1 And TypeName(sCells(R, c)) = "Date" Then
-                    CC(R, c) = xlFormatDate(sCells(R, c))
+                If R > 1 And TypeName(sCells(R - sR1 + 1, c - sC1 + 1)) = "Date" Then
+                    CC(R - sR1 + 1, c - sC1 + 1) = xlFormatDate(sCells(R - sR1 + 1, c - sC1 + 1))
                 Else
-                    CC(R, c) = sCells(R, c)
+                    CC(R - sR1 + 1, c - sC1 + 1) = sCells(R - sR1 + 1, c - sC1 + 1)
                 End If
 
             Next
