@@ -669,7 +669,7 @@ Public Class frmAddCalculatedColumns
         UpdateStatus(aaMsg(1763, "Adding column.", False), aaMsg(1764, "Please wait...", False), -1)
 
         ' Get the values for the column
-        If InStr(1, txtCriteria.Text, "Cumulative", VB.CompareMethod.Text) >= 1 Then
+        If radioCumulativeValue.Checked Then
             o = InStr(1, txtCriteria.Text, "(", VB.CompareMethod.Text)
 
             col = Chop(AllTrim(VB.Mid(txtCriteria.Text, o + 1)))
@@ -807,9 +807,9 @@ Public Class frmAddCalculatedColumns
 
                 ' Writing the computed values back over the same range replaces the formulas with
                 ' their results. Row 1 is left out so the header stays text.
-                saveCRange.Value2 = saveCRange.Value2
-
                 Err.Clear()
+
+                saveCRange.Value2 = saveCRange.Value2
 
                 If Err.Number Then
                     MsgBoxDebugPrint("Warning: Save As Values: " & Err.Description, MsgBoxStyle.Exclamation, Nothing)
