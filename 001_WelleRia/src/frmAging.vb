@@ -439,6 +439,8 @@ Public Class frmAging
             If nGroups > xlMaxAgeGroups Then
                 xlScreenRefresh(True, False, False)
                 StatusDone()
+                xlDeleteSheet(rr_Worksheet)
+                If bMultiUse Then xlDeleteSheet(Sheet)
                 Keys.cells = Nothing
                 jwMsgBox(aaMsg(1782, "Your worksheet contains ", False) & nGroups & _
                           aaMsg(1783, " groups. Only ", False) & xlMaxAgeGroups & _
@@ -460,6 +462,8 @@ Public Class frmAging
             If nGroups >= rppMaxGroups Then
                 xlScreenRefresh(True, False, False)
                 StatusDone()
+                xlDeleteSheet(rr_Worksheet)
+                If bMultiUse Then xlDeleteSheet(Sheet)
                 Keys.cells = Nothing
                 jwMsgBox(aaMsg(1782, "Your worksheet contains ", False) & nGroups & _
                           aaMsg(1783, " groups. Only ", False) & rppMaxGroups & _
@@ -845,7 +849,7 @@ Public Class frmAging
         Dim j As Integer
         nRows = rngBot - 1
         ColsRng = xlMakeColumnRange(2, rngTop, nRows)
-        rngXLabels = xlMakeRCColumnRange(1, rngTop, nRows)
+        rngXLabels = xlMakeRCColumnRange(Keys.nKeys + 1, rngTop, nRows)
 
         j = 0
 
@@ -1060,9 +1064,9 @@ Public Class frmAging
         ' ColumnNo returns.
         ReDim RequiredColumns(3)
         RequiredColumns(0) = 0
-        RequiredColumns(1) = Keys.ColumnNo(1)
-        RequiredColumns(2) = Keys.ColumnNo(2)
-        RequiredColumns(3) = Keys.ColumnNo(3)
+        RequiredColumns(1) = OrigKeys.ColumnNo(1)
+        RequiredColumns(2) = OrigKeys.ColumnNo(2)
+        RequiredColumns(3) = OrigKeys.ColumnNo(3)
 
         ScriptEmitRequiredFieldsEX(UBound(RequiredFields), RequiredFields, _
                         Keys.nKeys, RequiredColumns, wksSchema, False)
@@ -1115,6 +1119,7 @@ Public Class frmAging
         Dim cc As Integer
 
         c = lstTotals.SelectedIndex
+        If c < 0 Then Return
         cc = wksSchema.ColumnNumber(lstTotals.Items.Item(c).ToString, True)
 
         Dim o_chartOptions As New frmStratifyChartOptions
