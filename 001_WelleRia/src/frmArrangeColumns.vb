@@ -153,8 +153,8 @@ Public Class frmArrangeColumns
 
         source = xlMakeEntireColumnRange(fromCol)
 
-        ' Any Excel error here is swallowed, so callers always re-read the schema and list whether
-        ' or not the move happened.
+        ' Any Excel error here is shown to the user, and callers always re-read the schema and list
+        ' whether or not the move happened.
         Try
 
             wksSchema.Sheet.Columns(source).Select()
@@ -170,7 +170,7 @@ Public Class frmArrangeColumns
             AddinModule.ExcelApp.Selection.Insert(Shift:=xlToRight)
 
         Catch e As Exception
-
+            jwMsgBox(e.Message, True)
         End Try
 
 
@@ -276,6 +276,7 @@ Public Class frmArrangeColumns
 
         xlScreenRefresh(False)
         Dim targetCol As Integer
+        If destCol > fromCol Then destCol = destCol - 1
         targetCol = destCol - 1
 
         MoveColumn(fromCol, destCol)
