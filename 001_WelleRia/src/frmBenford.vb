@@ -585,13 +585,13 @@ Public Class frmBenford
 
             If bStatusCancel() Then Exit For
 
-            If Writer.wksRow >= xlaMaxRows() - 1000 Then Exit For
+            If SheetNo < bennSubsets AndAlso Writer.wksRow >= xlaMaxRows() - 1000 Then Exit For
 
         Next SheetNo
 
         ' After a normal finish SheetNo is bennSubsets + 1. This message therefore appears only
-        ' when the loop stopped at a subset before the last one.
-        If Not bStatusCancel() And SheetNo < bennSubsets Then
+        ' when the loop stopped before finishing the last subset.
+        If Not bStatusCancel() And SheetNo <= bennSubsets Then
             jwMsgBox(aaMsg(1895, "There is only enough room for ", False) & SheetNo & aaMsg(1896, " groups in the target worksheet", False), vbExclamation)
         End If
 
