@@ -94,7 +94,18 @@ Public Class frmBenfordMultiples
         Else
             Dim s As String
             s = ""
-            nBenfordMultiples = Multiple
+            Dim j As Integer
+            j = 0
+            ' Nonzero entries are moved to the front, keeping their order, and the slots they leave
+            ' are cleared.
+            For i = 1 To 12
+                If BenfordMultiples(i) <> 0 Then
+                    j = j + 1
+                    BenfordMultiples(j) = BenfordMultiples(i)
+                    If i > j Then BenfordMultiples(i) = 0
+                End If
+            Next
+            nBenfordMultiples = j
             ' Joins entries 1 to nBenfordMultiples with "|" and no trailing separator, e.g. 5, 10,
             ' 25 gives "5|10|25", the format Initialize reads back.
             For i = 1 To nBenfordMultiples
