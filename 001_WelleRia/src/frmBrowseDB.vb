@@ -308,6 +308,8 @@ Friend Class frmBrowseDB
         Dim table As TabPage
         Dim iListHeight As Integer
         Dim iGridHeight As Integer
+        Dim bRowAdded As Boolean = False
+        Dim bColAdded As Boolean = False
         '        
         If oDB.bOpen = False Then Exit Sub
         'If the table is already pulled up, just select its tab.
@@ -365,6 +367,7 @@ Friend Class frmBrowseDB
             ' Collection keys compare without case, and adding an existing key throws. The tab
             ' check above keeps a repeat open from reaching here.
             RowGrids.Add(rowGrid, tblName)
+            bRowAdded = True
 
             Dim Restrictions(3) As String
             Restrictions(0) = Nothing    'table_catalog
@@ -402,6 +405,7 @@ Friend Class frmBrowseDB
             colGrid.DataSource = dtCols
             '        
             ColGrids.Add(colGrid, tblName)
+            bColAdded = True
             '
             TabControl1.Controls.Add(table)
             TabControl1.SelectedIndex = TabControl1.TabCount - 1
@@ -412,6 +416,10 @@ Friend Class frmBrowseDB
             rowGrid.Height = iListHeight - colGrid.Height
 
         Catch ex As Exception
+            If (bRowAdded Or bColAdded) AndAlso Not TabControl1.TabPages.Contains(table) Then
+                If bRowAdded Then RowGrids.Remove(tblName)
+                If bColAdded Then ColGrids.Remove(tblName)
+            End If
             MsgBoxDebugPrint(ex.Message, MsgBoxStyle.Critical, Nothing)
         End Try
         '
