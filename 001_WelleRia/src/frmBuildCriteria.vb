@@ -135,7 +135,7 @@ Friend Class frmBuildCriteria
 
     Private Sub cmdClear_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdClear.Click
         If Len(txtExpr.Text) > 0 Then
-            If MsgBox(aaMsg(1823, "Are you sure?", False), MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, aaMsg(1824, "Confirm", False)) = MsgBoxResult.Yes Then
+            If MsgBox(aaMsg(1823, "Are you sure?", False), MsgBoxStyle.YesNo Or MsgBoxStyle.Question, aaMsg(1824, "Confirm", False)) = MsgBoxResult.Yes Then
                 txtExpr.Text = ""
             End If
         End If
@@ -351,7 +351,7 @@ Friend Class frmBuildCriteria
                             txtExpr.SelectionStart = StartPos
                         Case "Date"
                             txtExpr.Text = txtExpr.Text + "#" + v + "# "
-                            StartPos = l + Len(v) + 3
+                            StartPos = l + Len(CStr(v)) + 3
                             txtExpr.SelectionStart = StartPos
                         Case Else
                             txtExpr.Text = txtExpr.Text & CStr(v) & " "
