@@ -83,13 +83,13 @@ Public Class frmCellValues
         Dim nCols As Integer = Rng.Columns.Count
         Dim nRowsTotal As Integer = Rng.Rows.Count
 
-        ' The row and column counts are capped at the counts of the used range, so blank rows and
-        ' columns past it are not listed.
-        If nRowsTotal > wksSchema.Sheet.UsedRange.Rows.Count Then
-            nRowsTotal = wksSchema.Sheet.UsedRange.Rows.Count
+        ' The row and column counts are capped so the selection ends at the last row and column of
+        ' the used range, so blank rows and columns past it are not listed.
+        If nRowsTotal > wksSchema.Sheet.UsedRange.Rows.Count - Rng.Row + 1 Then
+            nRowsTotal = wksSchema.Sheet.UsedRange.Rows.Count - Rng.Row + 1
         End If
-        If nCols > wksSchema.Sheet.UsedRange.Columns.Count Then
-            nCols = wksSchema.Sheet.UsedRange.Columns.Count
+        If nCols > wksSchema.Sheet.UsedRange.Columns.Count - Rng.Column + 1 Then
+            nCols = wksSchema.Sheet.UsedRange.Columns.Count - Rng.Column + 1
         End If
 
         Dim firstDisplayCol As Integer = Rng.Column
@@ -292,6 +292,9 @@ Public Class frmCellValues
 
         ' Copy the values to a new worksheet
         Dim sheetName As String = xlCreateNewSheet("ColumnInfo", "", False, False, 30, Nothing)
+        If sheetName = "" Then
+            Exit Sub
+        End If
 
         ' The data goes to whatever sheet is active once the new sheet has been made.
         Dim wks As Excel.Worksheet = AddinModule.ExcelApp.ActiveSheet
@@ -345,7 +348,9 @@ Public Class frmCellValues
     Private Sub cmdCopy_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdCopy.Click
 
         Clipboard.Clear()
-        Clipboard.SetText(Grid.Clip)
+        If Not String.IsNullOrEmpty(Grid.Clip) Then
+            Clipboard.SetText(Grid.Clip)
+        End If
     End Sub
 
     Private Sub chkAlwaysOnTop_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkAlwaysOnTop.CheckedChanged
