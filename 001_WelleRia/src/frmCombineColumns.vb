@@ -266,9 +266,9 @@ Public Class frmCombineColumns
 
         UpdateStatusPC(aaMsg(2959, "Processing...", False), 0, ncols, "")
 
-        ' On Error Resume Next stays in force to the end of this handler, so it also covers the
+        ' On Error GoTo CombineFailed stays in force to the end of this handler, so it also covers the
         ' combining loop below.
-        On Error Resume Next
+        On Error GoTo CombineFailed
         For n = 1 To ncols
 
             col = lstOutputColumn.Items(n - 1).ToString
@@ -346,6 +346,10 @@ Public Class frmCombineColumns
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
 
         Me.Close()
+        Exit Sub
+
+CombineFailed:
+        jwMsgBox(Err.Description, True)
 
     End Sub
 
