@@ -40,7 +40,7 @@ Public Class frmCompareSheets
 				book = ExcelApp.Workbooks(FileNameOf(formParams(1)))
 			Else
 				book = ExcelApp.Workbooks.Open(formParams(1))
-				If Err.Number <> 0 Then GoTo SelectSecondSheetToCompare
+				If Err.Number <> 0 Then GoTo SelectSheetToInitiallyShow
 			End If
 			
 			If Err.Number = 0 Then
