@@ -69,20 +69,27 @@ Friend Class frmExtensions
         If CurrentKey = "" Then
             i = 1
         Else
-            ' When no root node matches, the For loop leaves i at Count + 1. The check below turns
-            ' that into the first node and clears the saved key.
+            ' When no root node matches, the For loop leaves i at Count + 1. A deeper node with that
+            ' key is then searched for; failing that, the check below turns that into the first node
+            ' and clears the saved key.
             For i = 1 To TV.Nodes.Count
                 If TV.Nodes(i - 1).Name = CurrentKey Then
                     Exit For
                 End If
             Next
         End If
-        If i > TV.Nodes.Count Then
-            CurrentKey = ""
-            i = 1
-        End If
+        Dim aFound() As TreeNode = Nothing
+        If i > TV.Nodes.Count And CurrentKey <> "" Then aFound = TV.Nodes.Find(CurrentKey, True)
+        If aFound IsNot Nothing AndAlso aFound.Length > 0 Then
+            TV.SelectedNode = aFound(0)
+        Else
+            If i > TV.Nodes.Count Then
+                CurrentKey = ""
+                i = 1
+            End If
 
-        TV.SelectedNode = TV.Nodes(i - 1)
+            TV.SelectedNode = TV.Nodes(i - 1)
+        End If
 
         Call EnableButtons()
         Initializing = False
@@ -204,15 +211,15 @@ Friend Class frmExtensions
                 End If
             End If
         End If
-        cmdDone.Enabled = IsNodeExtension(oNode)
-        mnuEditExtension.Enabled = IsNodeExtension(oNode)
+        cmdDone.Enabled = oNode IsNot Nothing AndAlso IsNodeExtension(oNode)
+        mnuEditExtension.Enabled = oNode IsNot Nothing AndAlso IsNodeExtension(oNode)
         ' Command sub-items loaded from an .ini share their workbook's file, so rename, delete,
         ' duplicate and move apply only to nodes whose key has no "!".
-        mnuRenameExtension.Enabled = IsNodeExtension(oNode) And InStr(1, oNode.Name, "!", vbTextCompare) = 0
-        mnuDeleteExtension.Enabled = IsNodeExtension(oNode) And InStr(1, oNode.Name, "!", vbTextCompare) = 0
-        mnuDuplicateExtension.Enabled = IsNodeExtension(oNode) And InStr(1, oNode.Name, "!", vbTextCompare) = 0
-        mnuRenameFolder.Enabled = Not IsNodeExtension(oNode) And Not oNode.Parent Is Nothing
-        mnuMoveExtension.Enabled = IsNodeExtension(oNode) And InStr(1, oNode.Name, "!", vbTextCompare) = 0
+        mnuRenameExtension.Enabled = oNode IsNot Nothing AndAlso IsNodeExtension(oNode) AndAlso InStr(1, oNode.Name, "!", vbTextCompare) = 0
+        mnuDeleteExtension.Enabled = oNode IsNot Nothing AndAlso IsNodeExtension(oNode) AndAlso InStr(1, oNode.Name, "!", vbTextCompare) = 0
+        mnuDuplicateExtension.Enabled = oNode IsNot Nothing AndAlso IsNodeExtension(oNode) AndAlso InStr(1, oNode.Name, "!", vbTextCompare) = 0
+        mnuRenameFolder.Enabled = oNode IsNot Nothing AndAlso Not IsNodeExtension(oNode) AndAlso Not oNode.Parent Is Nothing
+        mnuMoveExtension.Enabled = oNode IsNot Nothing AndAlso IsNodeExtension(oNode) AndAlso InStr(1, oNode.Name, "!", vbTextCompare) = 0
     End Sub
 
     Private Sub frmExtensions_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize, Me.Shown
@@ -304,7 +311,7 @@ Friend Class frmExtensions
         If bVBIDE Then
             szLibPath = "C:\@WelleRia5\WelleRia5\bin\Debug\welleria5.tlb"
         Else
-            szLibPath = PathAppend(AppPath, AppPath, "", "")
+            szLibPath = Replace(PathAppend(AppPath, AppDll, "", ""), ".dll", ".tlb")
         End If
 
         ' The active workbook, sheet and selection are captured before Workbooks.Open, which
@@ -633,6 +640,8 @@ Friend Class frmExtensions
         Else
             oNode.Name = sNewFolder
             oNode.Text = sName
+            CurrentKey = sNewFolder
+            Call LoadTree()
 
         End If
 
@@ -657,12 +666,17 @@ Friend Class frmExtensions
         oNode = TV.SelectedNode
         If Not IsNodeExtension(oNode) Then Exit Sub
         sPath = PathOf(oNode.Name)
-        sMask = PathAppend(sPath, BaseFileNameOf(oNode.Name) & "*.*", "", "")
+        sMask = PathAppend(sPath, BaseFileNameOf(oNode.Name) & ".*", "", "")
         sNewFolder = SelectFolder(sPath, aaMsg(3229, "Select New Location", False))
         If sNewFolder = "" Then Exit Sub
         ' Copy comes before delete, so a failed copy does not lose the originals. CurrentKey
         ' points at the new location so the reload can reselect the node.
+        Err.Clear()
         MaskFileCopy(sMask, sNewFolder)
+        If Err.Number <> 0 Then
+            jwMsgBox(Err.Description, True)
+            Exit Sub
+        End If
         MaskFileDelete(sMask)
         CurrentKey = PathAppend(sNewFolder, FileNameOf(oNode.Name), "", "")
         Call LoadTree()
@@ -696,7 +710,7 @@ Friend Class frmExtensions
             If isValidFileName(sFnew) = False Then
                 Call jwMsgBox(aaMsg(3224, "Invalid characters detected. Do not specify a file extension or use any special characters in the name.", False), True)
             Else
-                sNewFile = PathAppend(sPath, sFnew & ".xls", "", "")
+                sNewFile = PathAppend(sPath, sFnew & FileExtensionOf(sOrig), "", "")
                 If isFile(sNewFile) Then
                     Call jwMsgBox(aaMsg(3225, "An extension by that name already exists.", False), True)
                 Else
@@ -706,7 +720,9 @@ Friend Class frmExtensions
         Loop
         On Error Resume Next
         FileCopy(sOrig, sNewFile)
+        FileCopy(PathAppend(sPath, BaseFileNameOf(sOrig) & ".ini", "", ""), PathAppend(sPath, sFnew & ".ini", "", ""))
         newnode = oParent.Nodes.Add(sNewFile, sFnew)
+        If isFile(PathAppend(sPath, sFnew & ".ini", "", "")) Then Call LoadSubItemsIntoTree(sNewFile, PathAppend(sPath, sFnew & ".ini", "", ""), newnode)
     End Sub
 
     Private Sub mnuDownloadExtensions_Click(sender As Object, e As EventArgs) Handles mnuDownloadExtensions.Click
@@ -859,7 +875,11 @@ NoFileSelect:
         ' X extracts every file with its stored paths into dst, and -o overwrites existing files
         ' without asking.
         arg = "-o -p -r X " & src & " *.* " & dst & "\"
-        x3264.ShellExecute(0, "open", szCmd, arg, dst, 0)
+        ' The import waits for cabarc to finish, and a failed run raises an error so the caller
+        ' reports no success.
+        Dim oProc As Process = Process.Start(New ProcessStartInfo(szCmd, arg) With {.WorkingDirectory = dst, .WindowStyle = ProcessWindowStyle.Hidden})
+        oProc.WaitForExit()
+        If oProc.ExitCode <> 0 Then Throw New ApplicationException("cabarc.exe exit code " & oProc.ExitCode)
 
     End Sub
 
@@ -976,11 +996,16 @@ NoFileSelect:
                     Exit For
                 End If
             Next
-            If Not fFound Then Exit Sub
+            If Not fFound Then
+                Dim aFound() As TreeNode = TV.Nodes.Find(oWb.FullName, True)
+                If aFound.Length = 0 Then Exit Sub
+                oNode = aFound(0)
+            End If
         Else
             oNode = TV.SelectedNode
         End If
 
+        If InStr(1, oNode.Name, "!", vbTextCompare) > 0 Then oNode = oNode.Parent
         Call ParseNodeCmd(oNode.Name, ext, sCmd, sParam)
         If IsNodeExtension(oNode) Then
             If bForceClose Then

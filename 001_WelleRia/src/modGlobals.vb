@@ -90,9 +90,11 @@ Module modGlobals
         AppMajorVersion = oInfo.Version.Major
         AppMinorVersion = oInfo.Version.Minor
         AppRevision = oInfo.Version.Revision
-        ' The installed file, not the shadow copy a host may load (its folder holds no data files).
-        AppDll = New Uri(GetType(AddinModule).Assembly.CodeBase).LocalPath
-        AppPath = IO.Path.GetDirectoryName(AppDll)
+        ' The installed file, not the shadow copy a host may load (its folder holds no data files);
+        ' AppDll is its name, which callers join to AppPath.
+        Dim sDllFile As String = New Uri(GetType(AddinModule).Assembly.CodeBase).LocalPath
+        AppDll = IO.Path.GetFileName(sDllFile)
+        AppPath = IO.Path.GetDirectoryName(sDllFile)
         ProductPath = AppPath
         AppLanguagePath = ProductPath
 
