@@ -170,8 +170,9 @@ Public Class frmGaps
         ' to the sheet are not re-read.
         If Not GotColumnRange(c) Then
             Cursor = Cursors.WaitCursor
+            Err.Clear()
             GetColumnRange(c)
-            GotColumnRange(c) = True
+            GotColumnRange(c) = (Err.Number = 0)
             Cursor = Cursors.Default
         End If
         Dim d As Object
@@ -216,7 +217,7 @@ Public Class frmGaps
         ColAddr = xlMakeColumnRange(Col, wksSchema.FirstDataRow, wksSchema.FirstDataRow + r - 1)
 
         ColRange = wksSchema.Sheet.Range(ColAddr)
-        vCellArray = ColRange.Value
+        vCellArray = ColRange.Value2
         UpdateStatusPC(aaMsg(2081, "Generating Column Stats", False), -1, -1, "")
         ColumnRangeIsNumeric(Col) = True
         vSortedCellArray = xlCreateRangeArray(r, 1)
@@ -235,7 +236,7 @@ Public Class frmGaps
         c = r
         ' Walks back from the end past Nothing entries, so the high value is the last non-empty
         ' one after sorting.
-        Do While c > 0 And vSortedCellArray(c, 1) Is Nothing
+        Do While c > 0 AndAlso vSortedCellArray(c, 1) Is Nothing
             c = c - 1
         Loop
         ' If every cell is empty, c reaches 0. It is reset to 1 so the array is never indexed at
