@@ -31,11 +31,11 @@ Public Class frmImportDB
             Initialize = False
             Exit Function
         End If
+        ' Cleared before the data source list is filled, so selecting the saved data source loads
+        ' its tables. Change handlers fired by adFormInitialize still return from LoadTableList at once.
+        Initializing = False
         Call LoadDataSources()
         Call EnableButtons()
-        ' Cleared only after the data source list is filled, so the change handlers fired during
-        ' setup return from LoadTableList at once.
-        Initializing = False
         Initialize = True
     End Function
 
@@ -81,11 +81,13 @@ Public Class frmImportDB
 
                 ' Collection.Item raises an error for a key that was never added. That error is
                 ' ignored here, and error trapping stays off for the rest of the loop.
+                selColumns = Nothing
                 On Error Resume Next
                 selColumns = SelectedColumns.Item(sTable)
 
                 ' ImportItem returns -1 on failure and 0 for a skipped table. Otherwise it returns
                 ' the row after the last one written, so three data rows give 5.
+                k = -1
                 k = ImportItem(sTable, selColumns)
                 If k = -1 Then
                     ' After the last list entry there is nothing left to continue with, so only
@@ -307,8 +309,8 @@ GetNextTable:
         For i = 1 To Me.SelectedColumns.Count
             selCols = SelectedColumns.Item(i)
             s = ScriptCleanObjectName(THISAPP) & "Form.AddColumns (" & EncloseQuote(selCols.TableName, """")
-            ' The closing argument also supplies the ")" that ends the emitted AddColumns call.
-            s = s & "," & EncloseQuote(selCols.GetSelectedFieldList("", ""), """)")
+            ' The ")" appended after the quoted list ends the emitted AddColumns call.
+            s = s & "," & EncloseQuote(selCols.GetSelectedFieldList("", ""), """") & ")"
             ScriptEmitLine(s)
         Next
     End Sub
