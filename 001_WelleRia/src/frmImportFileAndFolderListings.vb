@@ -528,6 +528,7 @@ Public Class frmImportFileAndFolderListings
             ' CountFolderFiles already covered the subtree.
             If chkIncludeSubFolders.Checked Then
                 Process(dir.FullName, sMask, xlWriter)
+                If OutputRow > xlaMaxRows() Then Exit Sub
             End If
         Next
 
@@ -632,7 +633,7 @@ Err_:
         ' Type
         cells(1, 10) = sSTR_EMPTY
         ' Normal
-        cells(1, 11) = AttribMask(0, fld.Attributes)
+        cells(1, 11) = AttribMask(128, fld.Attributes)
         ' ReadOnly
         cells(1, 12) = AttribMask(1, fld.Attributes)
         ' Hidden
@@ -644,9 +645,9 @@ Err_:
         ' Archive
         cells(1, 16) = AttribMask(32, fld.Attributes)
         ' Alias
-        cells(1, 17) = AttribMask(64, fld.Attributes)
+        cells(1, 17) = AttribMask(1024, fld.Attributes)
         ' Compressed
-        cells(1, 18) = AttribMask(128, fld.Attributes)
+        cells(1, 18) = AttribMask(2048, fld.Attributes)
         ' Level
         cells(1, 19) = FolderLevel(PathOf(fld.FullName))
 
@@ -690,7 +691,7 @@ Err_:
         ' Type
         cells(1, 8) = sSTR_EMPTY
         ' Normal
-        cells(1, 9) = AttribMask(0, sFile.Attributes)
+        cells(1, 9) = AttribMask(128, sFile.Attributes)
         ' ReadOnly
         cells(1, 10) = AttribMask(1, sFile.Attributes)
         ' Hidden
@@ -702,9 +703,9 @@ Err_:
         ' Archive
         cells(1, 14) = AttribMask(32, sFile.Attributes)
         ' Alias
-        cells(1, 15) = AttribMask(64, sFile.Attributes)
+        cells(1, 15) = AttribMask(1024, sFile.Attributes)
         ' Compressed
-        cells(1, 16) = AttribMask(128, sFile.Attributes)
+        cells(1, 16) = AttribMask(2048, sFile.Attributes)
         ' Level
         cells(1, 17) = FolderLevel(PathOf(sFile.FullName))
 
@@ -742,7 +743,7 @@ Err_:
         ' Type
         cells(1, 8) = sSTR_EMPTY
         ' Normal
-        cells(1, 9) = AttribMask(0, fld.Attributes)
+        cells(1, 9) = AttribMask(128, fld.Attributes)
         ' ReadOnly
         cells(1, 10) = AttribMask(1, fld.Attributes)
         ' Hidden
@@ -754,9 +755,9 @@ Err_:
         ' Archive
         cells(1, 14) = AttribMask(32, fld.Attributes)
         ' Alias
-        cells(1, 15) = AttribMask(64, fld.Attributes)
+        cells(1, 15) = AttribMask(1024, fld.Attributes)
         ' Compressed
-        cells(1, 16) = AttribMask(128, fld.Attributes)
+        cells(1, 16) = AttribMask(2048, fld.Attributes)
         ' Level
         cells(1, 17) = FolderLevel(PathOf(fld.FullName))
 
