@@ -568,10 +568,10 @@ Partial Class frmMerge
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.CancelButton = Me.cmdCancel
         Me.ClientSize = New System.Drawing.Size(776, 497)
-        Me.Controls.Add(Me.optTSortD)
-        Me.Controls.Add(Me.optTSortA)
-        Me.Controls.Add(Me.optSSortD)
-        Me.Controls.Add(Me.optSSortA)
+        Me.GroupBox3.Controls.Add(Me.optTSortD)
+        Me.GroupBox3.Controls.Add(Me.optTSortA)
+        Me.GroupBox2.Controls.Add(Me.optSSortD)
+        Me.GroupBox2.Controls.Add(Me.optSSortA)
         Me.Controls.Add(Me.optPSortD)
         Me.Controls.Add(Me.optPSortA)
         Me.Controls.Add(Me.GroupBox5)
