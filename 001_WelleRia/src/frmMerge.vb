@@ -53,7 +53,7 @@ Public Class frmMerge
                 sWb = AddinModule.ExcelApp.Workbooks.Item(modFileSystemUtils.FileNameOf(wixinfo(1)))
             Else
                 sWb = AddinModule.ExcelApp.Workbooks.Open(wixinfo(1))
-                If Err.Number Then GoTo sset
+                If Err.Number Then GoTo sget
             End If
             If Not sWb Is Nothing Then
                 Err.Clear()
