@@ -82,7 +82,7 @@ Friend Class frmOptions
                 ' With no active workbook this throws. The empty catch then leaves the remaining
                 ' palette entries at 0 and the calculation label unchanged.
                 For lColor As Integer = 1 To 54
-                    xlColors(lColor) = CInt(CType(AddinModule.ExcelApp.ActiveWorkbook, Excel._Workbook)(lColor))
+                    xlColors(lColor) = CInt(CType(AddinModule.ExcelApp.ActiveWorkbook, Excel._Workbook).Colors(lColor))
                 Next lColor
                 With AddinModule.ExcelApp
                     Dim i As Excel.XlCalculation = .Calculation
@@ -104,6 +104,7 @@ Friend Class frmOptions
             txtTagCharacter.Text = xlaTagColumnIndicator()
             chkDDSeparateSheets.Checked = xlaGetSettingChecked("Settings", "DDSeparateSheets", False)
             chkTagEntireRow.Checked = xlaGetSettingChecked("Settings", "TagEntireRow", False)
+            chkTagBold.Checked = xlaGetSettingChecked("Settings", "TaggedFontWeight", False)
 
             txtMaxRowsForQuickStats.Text = xlaGetSetting("Settings", "MaxRowsForQuickStats", 1000, True)
 
@@ -152,7 +153,7 @@ Friend Class frmOptions
             bFrmOptionsOpen = False
             DebugPrint("Exception in frmOptions.Initialize: " & ex.Message)
         End Try
-        Return True
+        Return False
     End Function
 
     Private Sub Handle_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
@@ -334,9 +335,9 @@ Friend Class frmOptions
         xlDeleteSheet(oWks)
         If oWkbk IsNot Nothing Then
             AddinModule.ExcelApp.DisplayAlerts = False
-            ' Workbooks.Close closes every open workbook. Alerts are off, so the temporary one is
-            ' discarded without a save prompt.
-            AddinModule.ExcelApp.Workbooks.Close()
+            ' Only the temporary workbook is closed. Alerts are off, so it is discarded without a
+            ' save prompt.
+            CType(oWkbk, Excel._Workbook).Close(False)
             AddinModule.ExcelApp.DisplayAlerts = True
         End If
     End Sub
@@ -448,12 +449,12 @@ Friend Class frmOptions
         CopyLangFileToMyDocs("ExcelFunctions", NewPrefix)
         Dim vbListFile As String = PathAppend(ProductPath, THISAPP & ".languages.txt")
         Dim xlListFile As String = PathAppend(UserFolder, THISAPP & ".languages.txt")
-        ' The user list is seeded from the master list once; the new "name=code" line is then
+        ' The user list is seeded from the master list once; the new "code=name" line is then
         ' appended.
         If Not isFile(xlListFile) Then
             jwFileCopy(vbListFile, xlListFile)  'if the file doesn't exist, copy the master list to the user folder.
         End If
-        SaveTextFile(xlListFile, NewName & "=" & NewPrefix & vbNewLine, True)
+        SaveTextFile(xlListFile, NewPrefix & "=" & NewName & vbNewLine, True)
         MsgBoxDebugPrint("A new set of language files has been copied to " & UserFolder, MsgBoxStyle.Exclamation)
     End Sub
 
