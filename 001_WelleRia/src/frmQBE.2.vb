@@ -22,6 +22,7 @@ Partial Public Class frmQBE
     Public WithEvents cmbItemsContaining As System.Windows.Forms.TextBox
     Public WithEvents chkItems0Trailing As System.Windows.Forms.CheckBox
     Public WithEvents chkItems0 As System.Windows.Forms.CheckBox
+    Private bQueryCancelled As Boolean
 
 Public Function Initialize() As Boolean
     ReDim RequiredFields(xlaMaxCols)
@@ -101,13 +102,20 @@ End Sub
 ''' </summary>
 Private Sub cmdPreview_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdPreview.Click
     DoQBE()
-    bPreviewed = True
+    bPreviewed = Not chkAppendOutputToSheet.Checked
     Me.Show()
     Me.Select()
 End Sub
 
 Public Sub cmdDone_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDone.Click
     DoQBE()
+
+    ' A cancelled run tags and copies nothing, so the dialog stays open.
+    If bQueryCancelled Then
+        Me.Show()
+        Me.Select()
+        Exit Sub
+    End If
 
     ' When nothing matches, the dialog stays open so the criteria can be changed.
     If Not bAnyItemsSelected Then
@@ -190,6 +198,7 @@ Private Sub DoQBE()
 
     ReDim bSelectList(wksSchema.endRow)
     bSelectList(1) = True
+    bAnyItemsSelected = False
 
     ' This is an upper bound for the progress bar. For example, 3 columns with criteria and endRow
     ' 1001 give 3003, even though header rows are never counted as processed.
@@ -312,6 +321,7 @@ nextCol:
         End If
     End If
 
+        bQueryCancelled = bStatusCancel
         xlScreenRefresh(True, False, False)
 
         StatusDone()
@@ -361,9 +371,9 @@ Public Sub ParseVariantCSV(ByVal lin As String, ByRef args As Object, ByVal nArg
                 Exit For
             End If
             If bNumeric Then '20050927
-                ' Every value except the last is converted with CDec. Text that is not numeric
-                ' before a separator makes the conversion throw.
-                args(x) = CDec(VB.Left(lin, p - 1)) 'ensure like-numbers are the same numeric type: currency
+                ' Every value except the last is converted with CDec after jwVal, like the last
+                ' value.
+                args(x) = CDec(jwVal(VB.Left(lin, p - 1))) 'ensure like-numbers are the same numeric type: currency
             Else
                 args(x) = VB.Left(lin, p - 1)
             End If
@@ -376,6 +386,7 @@ Public Sub ParseVariantCSV(ByVal lin As String, ByRef args As Object, ByVal nArg
             End If
         Next x
     End If
+    If x > nArgs Then x = nArgs
     args(0) = x
 End Sub
 
