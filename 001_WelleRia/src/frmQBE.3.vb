@@ -405,7 +405,7 @@ NotNot:
         If wksQBE(c).bBlankDates Then
             nTests = nTests + 1
             ' A date counts as blank when it is either Nothing or an empty string.
-            If (vData Is Nothing) Or vData = "" Then
+            If (vData Is Nothing) Or Convert.ToString(vData) = "" Then
                 nPasses = nPasses + 1
                 If Not wksQBE(c).Band Then
                     GoTo NotNot
@@ -415,7 +415,7 @@ NotNot:
 
         If wksQBE(c).bYearEquals Then
             nTests = nTests + 1
-            If VB.Year(CDate(vData)) = wksQBE(c).YearEquals Then
+            If IsDate(vData) AndAlso VB.Year(CDate(vData)) = wksQBE(c).YearEquals Then
                 nPasses = nPasses + 1
                 If Not wksQBE(c).Band Then
                     GoTo NotNot
@@ -425,7 +425,7 @@ NotNot:
 
         If wksQBE(c).bMonthEquals Then
             nTests = nTests + 1
-            If VB.Month(CDate(vData)) = wksQBE(c).MonthEquals Then
+            If IsDate(vData) AndAlso VB.Month(CDate(vData)) = wksQBE(c).MonthEquals Then
                 nPasses = nPasses + 1
                 If Not wksQBE(c).Band Then
                     GoTo NotNot
@@ -435,7 +435,7 @@ NotNot:
 
         If wksQBE(c).bDayEquals Then
             nTests = nTests + 1
-            If VB.Day(CDate(vData)) = wksQBE(c).DayEquals Then
+            If IsDate(vData) AndAlso VB.Day(CDate(vData)) = wksQBE(c).DayEquals Then
                 nPasses = nPasses + 1
                 If Not wksQBE(c).Band Then
                     GoTo NotNot
@@ -447,7 +447,7 @@ NotNot:
             nTests = nTests + 1
             ' With vbSunday as the first day, Sunday is 1 and Saturday is 7. DOWEquals has to use
             ' that numbering.
-            If Weekday(CDate(vData), vbSunday) = wksQBE(c).DOWEquals Then
+            If IsDate(vData) AndAlso Weekday(CDate(vData), vbSunday) = wksQBE(c).DOWEquals Then
                 nPasses = nPasses + 1
                 If Not wksQBE(c).Band Then
                     GoTo NotNot
