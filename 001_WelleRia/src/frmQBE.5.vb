@@ -715,8 +715,8 @@ Partial Public Class frmQBE
         currentFrameDirty = True
         SaveCurrentFrame(False)
         ' Turns the zero-based index into the column number for the R1C reference, so index 0
-        ' gives "R1C1". The last list item is left unchanged.
-        If iCol < lstColumns.Items.Count - 1 Then iCol = iCol + 1
+        ' gives "R1C1".
+        iCol = iCol + 1
         ' A failing Goto is ignored, so the criteria summary is still rebuilt.
         On Error Resume Next
         AddinModule.ExcelApp.Goto("R1C" & iCol)
