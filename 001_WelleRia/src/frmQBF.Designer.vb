@@ -153,7 +153,7 @@ Partial Class frmQBF
         Me.chkHighlightRows.Name = "chkHighlightRows"
         Me.chkHighlightRows.Size = New System.Drawing.Size(176, 17)
         Me.chkHighlightRows.TabIndex = 3
-        Me.chkHighlightRows.Text = "Copy Rows To New Worksheet"
+        Me.chkHighlightRows.Text = "Tag Cells In Original Worksheet"
         Me.chkHighlightRows.UseVisualStyleBackColor = True
         '
         'GroupBox2
