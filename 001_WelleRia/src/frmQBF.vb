@@ -10,6 +10,7 @@ Public Class frmQBF
     Dim bSelectList As Boolean
 
     Dim bAnyItemsSelected As Boolean
+    Dim bQueryCancelled As Boolean
     Dim QueryColumn As Integer
     Dim mru As New clsMRU
     Dim p_frmCriteria As frmBuildCriteria
@@ -175,6 +176,13 @@ Public Class frmQBF
             xlaSaveSetting("Settings", "QBFCriteria", txtCriteria.Text)
         End If
 
+        If bQueryCancelled Then
+            Me.Show()
+            Me.Select()
+            xlAddinStatus = 1
+            Exit Sub
+        End If
+
         If Not bAnyItemsSelected Then
             jwMsgBox(aaMsg(2237, "No rows matched your criteria", False), True)
 
@@ -236,6 +244,8 @@ Public Class frmQBF
         Dim Comment As String
 
         DoQueryEX = False
+        bAnyItemsSelected = False
+        bQueryCancelled = False
 
         xlEX = ExcelApp
         ' Keeps the user's selection so it can be reselected after the Select calls below.
@@ -244,6 +254,7 @@ Public Class frmQBF
         '  turn off various EX control settings
         '
         WkbDirtyStack.Save(Nothing)
+        On Error GoTo noQueryResultslabel
         xlScreenRefresh(False, False, False)
         StatusInit(False)
 
@@ -289,12 +300,13 @@ Public Class frmQBF
         '  Might as well delete the temporary column now before we forget
         '
         wksSchema.DeleteColumn("QBFtemp")
+        c = 0
 
         tags = xlCreateRangeArray(wksSchema.nRows, 1)
         tags(1, 1) = xlaTagColumnName()
 
-        ' Errors from here on go to the label and leave the return value False. Earlier errors are
-        ' not routed there.
+        ' Errors from here on go to the label and leave the return value False, as do earlier
+        ' errors after the handler set near the top.
         On Error GoTo noQueryResultslabel
         ' Counts the header row plus the matches, so 5 matching rows show as 6 in the note.
         r = 1
@@ -311,6 +323,7 @@ Public Class frmQBF
             ' After a cancel nothing is tagged or copied, yet the function still returns True.
             If bStatusCancel() Then Exit For
         Next p
+        bQueryCancelled = bStatusCancel()
 
         If Not bStatusCancel() Then
 
@@ -374,7 +387,9 @@ Public Class frmQBF
 
 noQueryResultslabel:
 
-        ExcelApp.Range(xlMakeCellRange(1, c)).EntireColumn.Delete()
+        If c > 0 Then
+            ExcelApp.Range(xlMakeCellRange(1, c)).EntireColumn.Delete()
+        End If
 
         On Error GoTo 0
         WkbDirtyStack.Restore()
