@@ -118,7 +118,7 @@ Public Class frmRowView
 
         Row = Range.Row
         Col = Range.Column
-        nCols = Sheet.UsedRange.Columns.Count
+        nCols = Sheet.UsedRange.Column + Sheet.UsedRange.Columns.Count - 1
         ' Row and Column give the top-left cell of a multi-cell selection, so only that cell's row
         ' is shown.
         Range = Sheet.Range(xlMakeRange(Row, 1, Row, nCols))
@@ -305,7 +305,7 @@ Public Class frmRowView
             c = Grid.Row
             ' Row 0 is the header. Only the column changes, and the sheet row stays the one
             ' currently selected.
-            If c > 0 Then AddinModule.ExcelApp.Goto(xlRC(r, c), True)
+            If c > 0 AndAlso c <> CurrentRange.Column Then AddinModule.ExcelApp.Goto(xlRC(r, c), True)
         Catch ex As System.Exception
         End Try
     End Sub
