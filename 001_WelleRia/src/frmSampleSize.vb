@@ -81,13 +81,13 @@ Friend Class frmSampleSize
         Dim ss As Integer
         Dim s As String
 
-        cmdToSheet.Enabled = True
-
         If Not GetParms(EER, TDR, True) Then
 
             Exit Sub
 
         End If
+
+        cmdToSheet.Enabled = True
 
         Me.Cursor = Cursors.WaitCursor
 
@@ -115,7 +115,7 @@ Friend Class frmSampleSize
             ScriptEmitLine("ReDim rsSampleSize(1)")
 
             ' The script gets fractions, not percents: a 5% risk appears as 0.05.
-            s = "rsSampleSize(1) = aData.SampleSize" & "(" & (Risk / 100) & ", " & EER & ", " & TDR & ")"
+            s = "rsSampleSize(1) = aData.SampleSize" & "(" & (Risk / 100).ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & EER.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & TDR.ToString(System.Globalization.CultureInfo.InvariantCulture) & ")"
 
             ScriptEmitLine(s)
 
@@ -796,6 +796,12 @@ Friend Class frmSampleSize
         '
         Dim Result As Double
 
+        ' With k above n every outcome counts, so the cumulative probability is 1.
+        If k > n Then
+            xlBinomial = 1
+            Exit Function
+        End If
+
         Try
             ' The final True asks for the cumulative probability of k or fewer occurrences. Any
             ' exception leaves Result at 0.
@@ -920,7 +926,7 @@ Friend Class frmSampleSize
         End If
 
         TDR = jwCDbl(Me.txtTDR.Text)
-        If TDR < 0 Then
+        If TDR < 0 Or TDR > 100 Then
             Exit Sub
         Else
 
