@@ -143,7 +143,7 @@ Public Class frmSampling
         ' An empty name stops the run and shows the dialog again with its entries intact.
         If RS_As_String = "" Then
             Me.Show()
-            xlScreenRefresh(False, False, False)
+            xlScreenRefresh(True, False, False)
             Me.Select()
             Exit Sub
         End If
