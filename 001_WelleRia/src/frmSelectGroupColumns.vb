@@ -47,6 +47,15 @@ Friend Class frmSelectGroupColumns
 			CopyCombo(oParentForm.cmbPSortCol, cmbPSortCol)
 			CopyCombo(oParentForm.cmbSSortCol, cmbSSortCol)
 			CopyCombo(oParentForm.cmbTSortCol, cmbTSortCol)
+			
+			' A parent lacking any of these option buttons leaves the dialog's defaults in place.
+			On Error Resume Next
+			optPSortA.Checked = oParentForm.optPSortA.Checked
+			optPSortD.Checked = oParentForm.optPSortD.Checked
+			optSSortA.Checked = oParentForm.optSSortA.Checked
+			optSSortD.Checked = oParentForm.optSSortD.Checked
+			optTSortA.Checked = oParentForm.optTSortA.Checked
+			optTSortD.Checked = oParentForm.optTSortD.Checked
 		End If 
 		
 		Initializing = False
