@@ -107,6 +107,7 @@ Friend Class frmSelectWorkbook
 
 
     Private Sub lstWB_Click(sender As System.Object, e As System.EventArgs) Handles lstWB.Click
+        If Me.lstWB.SelectedIndex < 0 Then Return
         xlSelectedSheet = GetSheet(Me.lstWB.SelectedIndex)
         xlSelectedBook = GetBook(lstWB.SelectedIndex)
     End Sub
