@@ -127,9 +127,9 @@ Friend Class frmSelectWorksheet
         Next
     End Sub
     ''' <summary>
-    ''' Finds the first sheet row whose text starts with the sheet name, searching from the matching
-    ''' book row onward. If no book row matches, the search starts past the end and nothing is
-    ''' selected.
+    ''' Finds the first sheet row named shtName, searching from the matching book row up to the next
+    ''' book row, or the whole list when wkbName is empty. If no book row matches, the search starts
+    ''' past the end and nothing is selected.
     ''' </summary>
     Public Sub SelectSheet(ByVal wkbName As String, ByVal shtName As String)
         Dim i As Integer
@@ -148,7 +148,11 @@ Friend Class frmSelectWorksheet
 
         Dim l_i As Integer = 0
         For l_i = i To lstWB.Items.Count - 1
-            If (lstWB.Items(l_i).ToString().StartsWith("  " + shtName)) Then
+            If wkbName <> "" AndAlso l_i > i AndAlso Not lstWB.Items(l_i).ToString().StartsWith(" ") Then
+                l_i = lstWB.Items.Count
+                Exit For
+            End If
+            If (lstWB.Items(l_i).ToString().StartsWith("  ") AndAlso lstWBTags(l_i) = shtName) Then
                 Exit For
             End If
         Next
