@@ -125,6 +125,7 @@ Friend Class frmSettings
             ElseIf Not isValidFileName(AllTrim(sDesc)) Then
                 jwMsgBox(aaMsg(2308, "The description may not contain special characters like . / ? * \", False), True)
             Else
+                sDesc = AllTrim(sDesc)
                 sNewFilePath = PathAppend(SettingPath, sDesc & "." & SettingType & THISAPPExt, "", "")
                 ' On Error Resume Next stays active for the rest of this method, so a failed
                 ' rename (bad name or existing target) sets Err and the loop prompts again instead
@@ -158,9 +159,10 @@ Friend Class frmSettings
 
         If MsgBox(aaMsg(1823, "Are you sure?", False), vbQuestion + vbYesNo, aaMsg(2179, "Confirm Delete", False)) = vbYes Then
             On Error Resume Next
+            Err.Clear()
             Kill(PathAppend(SettingPath, SettingFile, "", ""))
-            ' The list entry is removed even when Kill fails, because errors are ignored here.
-            lstFiles.Items.RemoveAt(lstFiles.SelectedIndex)
+            ' The list entry is removed only when Kill succeeds.
+            If Err.Number = 0 Then lstFiles.Items.RemoveAt(lstFiles.SelectedIndex)
             On Error GoTo 0
         End If
 
@@ -197,7 +199,7 @@ Friend Class frmSettings
 
         ' Answering Yes falls through and the existing file is overwritten.
         If isFile(PathAppend(SettingPath, SettingFile, "", "")) Then
-            If MsgBox(aaMsg(2311, "That settings file already exists. Would you like to overwrite it?", False), vbQuestion + vbYesNo + vbCritical, aaMsg(1824, "Confirm", False)) = vbNo Then
+            If MsgBox(aaMsg(2311, "That settings file already exists. Would you like to overwrite it?", False), vbQuestion + vbYesNo, aaMsg(1824, "Confirm", False)) = vbNo Then
                 Exit Sub
             End If
         End If
