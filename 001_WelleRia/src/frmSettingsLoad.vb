@@ -117,6 +117,7 @@ Friend Class frmSettingsLoad
             ElseIf Not isValidFileName(AllTrim(NewTitle)) Then
                 jwMsgBox(aaMsg(2308, "The description may not contain special characters like . / ? * \", False), True)
             Else
+                NewTitle = AllTrim(NewTitle)
                 NewFile = PathAppend(SettingPath, NewTitle & "." & SettingType & THISAPPExt, "", "")
                 ' Rename errors land in Err instead of raising; Err.Clear at the top of the loop
                 ' resets it for each try.
@@ -153,7 +154,11 @@ Friend Class frmSettingsLoad
             On Error Resume Next
             Kill(PathAppend(SettingPath, SettingFile, "", ""))
 
-            lstFiles.Items.RemoveAt(lstFiles.SelectedIndex)
+            If Err.Number <> 0 Then
+                jwMsgBox(Err.Description, True)
+            Else
+                lstFiles.Items.RemoveAt(lstFiles.SelectedIndex)
+            End If
             On Error GoTo 0
         End If
 
