@@ -102,7 +102,7 @@ Friend Class frmSettingsSave
         If isFile(PathAppend(SettingPath, _
                              SettingFile, "", "")) = True Then
             If MsgBox(aaMsg(2311, "That settings file already exists. Would you like to overwrite it?", False), _
-                      MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.Critical, _
+                      MsgBoxStyle.Question + MsgBoxStyle.YesNo, _
                       aaMsg(1824, "Confirm", False)) = MsgBoxResult.No Then Exit Sub
         End If
 
