@@ -266,6 +266,8 @@ Public Class frmSplitColumns
                     End If
                 Next
                 Target = Nothing
+                v(1, 1) = InCells(1, 1)
+                InCellsText = v
             End If
         End If
 
@@ -284,12 +286,17 @@ Public Class frmSplitColumns
             GoTo SplitExit
         End If
 
+        If InCellsText IsNot Nothing Then
+            v = InCells
+            InCells = InCellsText
+        End If
         If chkLeft.Checked Then DoLeft(i, chkLeftRemainder.Checked)
         If bError Then GoTo SplitDone
         If chkRight.Checked Then DoRight(i, chkRightRemainder.Checked)
         If bError Then GoTo SplitDone
         If chkMid.Checked Then DoMid(i)
         If bError Then GoTo SplitDone
+        If InCellsText IsNot Nothing Then InCells = v
         If chkDebits.Checked Then DoDebits(i)
         If bError Then GoTo SplitDone
 
@@ -303,6 +310,7 @@ SplitExit:
 SplitDone:
 
         InCells = Nothing
+        InCellsText = Nothing
 
     End Sub
 
@@ -613,20 +621,30 @@ SplitDone:
     End Sub
 
     ''' <summary>
-    ''' Weekday with Sunday as the first day gives 1 for Sunday through 7 for Saturday. Unlike the
-    ''' other date steps, this one has no conversion check or per-row catch.
+    ''' Weekday with Sunday as the first day gives 1 for Sunday through 7 for Saturday. Same
+    ''' conversion rules as DoYear.
     ''' </summary>
     Private Sub DoDow(ByVal i As Integer)
         Dim v As Object
         Dim sMsg As String
         Dim nCtr As Integer
+        Dim d As Date
+        Dim er As Exception
 
         v = xlCreateRangeArray(wksSchema.endRow, 1)
 
         v(1, 1) = wksSchema.ColumnName(SplitCols(i), False) & "." & AllTrim(txtDow.Text)
 
         For nCtr = 2 To wksSchema.endRow
-            v(nCtr, 1) = Weekday(InCells(nCtr, 1), FirstDayOfWeek.Sunday)
+            Try
+                d = jwToDate(InCells(nCtr, 1))
+                If bjwToDateConversionError Then
+                    v(nCtr, 1) = -1
+                Else
+                    v(nCtr, 1) = Weekday(d, FirstDayOfWeek.Sunday)
+                End If
+            Catch er
+            End Try
         Next
 
         If Not xlInsertColumn(wksSchema.Sheet, SplitCols(i) + 1, 1, wksSchema.endRow, v, "") Then
@@ -913,9 +931,8 @@ SplitDone:
                 Exit Function
             End If
             nStart = jwIntVal(txtMidStart.Text)
-            ' Only 0 and values over 250 are rejected here; the count check below requires 1 to
-            ' 250.
-            If (nStart = 0) Or (nStart > 250) Then
+            ' The start and the count below must both be 1 to 250.
+            If (nStart < 1) Or (nStart > 250) Then
                 jwMsgBox(aaMsg(2343, "The start position should be between 1 and 250", False), True)
                 RetVal = False
                 txtMidStart.Select()
