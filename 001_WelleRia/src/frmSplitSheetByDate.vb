@@ -187,9 +187,15 @@ Public Class frmSplitSheetByDate
         ' Row 1 holds the header for the new key column, so the loop starts at row 2.
         dateVal(1, 1) = sKeyName
         ' a blank cell makes the date conversion fail
-        On Error Resume Next
         For iLoop As Integer = 2 To wksTmpSchema.endRow
-            date1 = DateTime.FromOADate(CDbl(s(iLoop, 1)))
+            ' a row without a valid date is given a blank key
+            Try
+                If s(iLoop, 1) Is Nothing Then Throw New InvalidCastException()
+                date1 = DateTime.FromOADate(CDbl(s(iLoop, 1)))
+            Catch ex As Exception
+                dateVal(iLoop, 1) = ""
+                Continue For
+            End Try
             Select Case SplitDateOption
                 Case SplitByYear
                     iDateKey = Year(date1)
@@ -228,7 +234,9 @@ Public Class frmSplitSheetByDate
         For group = 1 To groups
             ' For example, group 1 of 4 gives Int(25)+1 = 26.
             UpdateStatus(aaMsg(2327, "Splitting ") & wksSchema.sSheetName, aaMsg(1811, "Group # ") & group, Int(group * 100 / groups) + 1)
-            If SplitDateOption = SplitByMonth Then
+            If CStr(groupBy.GroupKey(group)) = "" Then
+                sCell = groupPrefix & aaMsg(3283, "blank")
+            ElseIf SplitDateOption = SplitByMonth Then
                 ' Month key is 1-12, shown as the month name.
                 sCell = groupPrefix & MonthName(Val(groupBy.GroupKey(group)))
             ElseIf SplitDateOption = SplitByDayOfWeek Then
