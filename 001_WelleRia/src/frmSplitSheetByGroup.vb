@@ -305,6 +305,9 @@ Public Class frmSplitSheetByGroup
         sName = wksSchema.sSheetName & aaMsg(2351, " Split")
         If xlSelectWorksheet(aaMsg(1961, "Select Output Sheet"), wksSchema, sName, True, True, True, True) Then
             tmpSheet = CType(AddinModule.ExcelApp.ActiveSheet, Excel.Worksheet)
+        Else
+            StatusDone()
+            Return
         End If
 
         'Copy the sheet
@@ -345,7 +348,9 @@ Public Class frmSplitSheetByGroup
             nInsertRows = nPadRows - (Groups.GroupRowCount(i) Mod nPadRows)
 
             'insert blank rows
-            If chkInsertBefore.Checked Then
+            If nInsertRows = nPadRows Then
+                'group already fills whole blocks
+            ElseIf chkInsertBefore.Checked Then
                 wksNewSchema.InsertRows(Groups.GroupStartRow(i), nInsertRows)
                 ' Every insert is followed by UpdateIndex with the same row count, before the next
                 ' group's GroupStartRow is read.
@@ -405,6 +410,9 @@ Public Class frmSplitSheetByGroup
         sName = wksSchema.sSheetName & aaMsg(2351, " Split")
         If xlSelectWorksheet(aaMsg(1961, "Select Output Sheet"), wksSchema, sName, True, True, True, True) Then
             tmpSheet = CType(AddinModule.ExcelApp.ActiveSheet, Excel.Worksheet)
+        Else
+            StatusDone()
+            Return
         End If
 
         'Copy the sheet
