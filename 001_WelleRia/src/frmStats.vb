@@ -46,6 +46,8 @@ Public Class frmStats
 
 		' Initialize the form fields from the saved settings:
 		chkColumnwise.Checked = xlaGetSettingChecked(SettingsType, "bColumnwise", True)
+		chkOutliers.Checked = xlaGetSettingChecked(SettingsType, "bOutliers", False)
+		chkAddOutliers.Checked = xlaGetSettingChecked(SettingsType, "bAddOutliers", False)
 		txtOutliers.Text = xlaGetSetting(SettingsType, "Outliers", "", False)
 
 		Initializing = False
