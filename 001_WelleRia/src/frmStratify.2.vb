@@ -171,11 +171,11 @@ Partial Public Class frmStratify
             If optPSortD.Checked Then sKeyFieldList = sKeyFieldList & "/D"
         End If
         If cmbSSortCol.Text <> "" And cmbSSortCol.Text <> aaMsg(1771, "None", False) Then
-            sKeyFieldList = sKeyFieldList & "," & cmbSSortCol.Text
+            sKeyFieldList = sKeyFieldList & If(sKeyFieldList = "", "", ",") & cmbSSortCol.Text
             If optSSortD.Checked Then sKeyFieldList = sKeyFieldList & "/D"
         End If
         If cmbTSortCol.Text <> "" And cmbTSortCol.Text <> aaMsg(1771, "None", False) Then
-            sKeyFieldList = sKeyFieldList & "," & cmbTSortCol.Text
+            sKeyFieldList = sKeyFieldList & If(sKeyFieldList = "", "", ",") & cmbTSortCol.Text
             If optTSortD.Checked Then sKeyFieldList = sKeyFieldList & "/D"
         End If
 
