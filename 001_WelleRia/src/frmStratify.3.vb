@@ -141,12 +141,12 @@ IGNOREGRIDEXTENDERROR:
                     StratifyChartColumns(i) = -1
                 Next i
                 i = lstTotals1.SelectedIndex
-                If wksSchema.ColumnNumber(lstTotals1.Items(i).ToString, True) > 0 Then StratifyChartColumns(1) = 2 Else StratifyChartColumns(1) = 0
+                If i >= 0 AndAlso wksSchema.ColumnNumber(lstTotals1.Items(i).ToString, True) > 0 Then StratifyChartColumns(1) = 2 Else StratifyChartColumns(1) = 0
             Else
                 i = lstTotals1.SelectedIndex
                 ' Without a total column in the schema, entries 3 to 8 have no source and are
                 ' cleared.
-                If wksSchema.ColumnNumber(lstTotals1.Items(i).ToString, True) <= 0 Then
+                If i < 0 OrElse wksSchema.ColumnNumber(lstTotals1.Items(i).ToString, True) <= 0 Then
                     For i = 3 To 8
                         StratifyChartColumns(i) = -1
                     Next i
@@ -233,7 +233,7 @@ IGNOREGRIDEXTENDERROR:
         TitleText = TitleText & aaMsg(1789, "From ", False) & wksSchema.sBookName & "!" & wksSchema.sSheetName & vbLf
         TitleText = TitleText & aaMsg(2417, "Column ", False) & lstTotals.Text & vbLf
         TitleText = TitleText & aaMsg(1792, "Total Column: ", False) & lstTotals1.Text & vbLf
-        TitleText = TitleText & aaMsg(2418, "Bands ", False) & Strat.nBands
+        TitleText = TitleText & aaMsg(2418, "Bands ", False) & Strat.nBands & ": "
         For i = 1 To Strat.nBands
             TitleText = TitleText & Strat(i).vLow & " - " & Strat(i).vHigh
             If (i < Strat.nBands) Then TitleText = TitleText & ", "
