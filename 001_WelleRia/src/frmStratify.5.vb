@@ -85,8 +85,8 @@ Partial Public Class frmStratify
             If nSampleSize < 0 Or nSampleSize > nPop Then
                 jwMsgBox(aaMsg(2411, "For strata # ", False) & i & aaMsg(2412, ", the sample size may not exceed the population count.", False), True)
                 Exit Sub
-            ElseIf nSampleSize <> 0 Then
-                NumBandsSampling = NumBandsSampling + 1
+            Else
+                If nSampleSize <> 0 Then NumBandsSampling = NumBandsSampling + 1
                 'store sample size
                 If i <= Strat.nBands Then
                     Strat.Item(i).vSampleSize = nSampleSize
