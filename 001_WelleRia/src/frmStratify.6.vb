@@ -214,7 +214,7 @@ Partial Public Class frmStratify
 			' lstTotals, so no autofill is triggered from this call.
 			optAutoFillFixed_CheckedChanged(sender, e)
 			txtAutoIncr.Enabled = True
-			cmdAutoFill.Enabled = True
+			cmdAutoFill.Enabled = optAutoFillN.Checked
 		End If
 		If CurrentProfileColumnType = dbColNumber Then
 			' If the profiled column is not among the totals, FindLstTotals1 returns 0 and the
