@@ -216,7 +216,7 @@ Partial Public Class frmStratify
 
             i = i + 1
             ''Blank row
-            ClearGridRow(i, False)
+            ClearGridRow(c + i, False)
 
             ''Move to next display start row
             i = i + 1
