@@ -97,7 +97,10 @@ Partial Public Class frmStratify
 
 		StratKeys.nKeys = 0
 		If chkGroup.Checked Then
-			If Not CheckAndSetGroupFields(Me, StratKeys, wksSchema, False, False) Then Exit Sub
+			If Not CheckAndSetGroupFields(Me, StratKeys, wksSchema, False, False) Then
+				gMacroRecord = False
+				Exit Sub
+			End If
 		End If
 
 		ScriptEmitLine("' ----- " & THISAPP & " Settings: " & SettingsType)
