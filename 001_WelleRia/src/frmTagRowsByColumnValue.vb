@@ -295,6 +295,7 @@ Public Class frmTagRowsByColumnValue
                     End If
                 End If
             Else
+                bMeetsCriteria = False
                 Select Case vSelectChk
                     Case "="
                         ' The other column is compared row by row with raw cell values, not with
@@ -410,6 +411,7 @@ Public Class frmTagRowsByColumnValue
         Next
 
 
+        Err.Clear()
         'Tag or untag rows that match the criteria
         If chkUntag.Checked Then
             ' Rows marked as matches lose their tag and all other rows keep theirs. Row 1 is never
@@ -423,6 +425,13 @@ Public Class frmTagRowsByColumnValue
             wksSchema.tagRange.Value = cValues
         Else
             wksSchema.tagRange.Value = resultArray
+        End If
+        If Err.Number <> 0 Then
+            On Error GoTo 0
+            jwMsgBox(aaMsg(-1, "The tags could not be written", False), True)
+            Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
+            Me.Close()
+            Exit Sub
         End If
 
         Call wksSchema.ConditionalFormat(False)
