@@ -210,8 +210,10 @@ Public Class frmTop10
         If (TopKeys.nKeys = 1) Then
 
             'create 1 to n1 rows only
-            sRange = xlMakeRange(nTop + 2, 1, wksSchema.endRow, wksSchema.endCol)
-            Sheet.Range(sRange).Delete()
+            If nTop + 2 <= wksSchema.endRow Then
+                sRange = xlMakeRange(nTop + 2, 1, wksSchema.endRow, wksSchema.endCol)
+                Sheet.Range(sRange).Delete()
+            End If
 
         Else
             'copy subset of key points to array
