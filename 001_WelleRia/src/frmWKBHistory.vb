@@ -78,7 +78,6 @@ Friend Class frmWKBHistory
         GridRowSel = xlaGetSetting("Settings", "WorkbookHistoryGridRowSel", 1, True)
 
         InitGrid()
-        If GridRowSel >= Grid.Rows.Count Then GridRowSel = Grid.Rows.Count - 1
         Grid.Row = 1
         Grid.Col = 0
 
@@ -88,6 +87,14 @@ Friend Class frmWKBHistory
         ' When this changes the index it raises SelectedIndexChanged, which sets ShowMask to "**"
         ' and runs the refresh path, so the grid is built a second time here.
         cmbShow.SelectedIndex = 0
+        ' The refresh above drops entries whose files are gone, so the saved rows are clamped
+        ' to the rebuilt grid. A saved row below 1 keeps the cursor on the first row.
+        If GridRow >= Grid.Rows.Count Then GridRow = Grid.Rows.Count - 1
+        If GridRowSel >= Grid.Rows.Count Then GridRowSel = Grid.Rows.Count - 1
+        If GridRow >= 1 And GridRowSel >= 1 Then
+            Grid.Row = GridRow
+            Grid.RowSel = GridRowSel
+        End If
 
         Grid.Select()
 
@@ -557,7 +564,7 @@ nextI:
 
         ' Cats collects each distinct non-empty category once, from index 1 in first-seen order;
         ' categories "A", "B", "A" give Cats(1) = "A", Cats(2) = "B" and cCats = 2.
-        Cats = xlCreateRangeArray(Grid.Rows.Count, 0)
+        Cats = xlCreateRangeArray(oResources.WorkbookHistory.Count() + 1, 0)
         cCats = 0
         For I = 1 To oResources.WorkbookHistory.Count()
             S = oResources.WorkbookHistory.Category(I)
@@ -579,6 +586,10 @@ nextI:
 
 nextI:
         Next I
+
+        For found2 = 1 To cCats
+            cmbShow.Items.Add(aaMsg(2542, "Category", False) & "=" & Cats(found2))
+        Next found2
 
         ' Items.Clear leaves no selection, so restoring the old index raises SelectedIndexChanged
         ' and rebuilds the grid through the refresh path. An out-of-range index throws and the

@@ -309,10 +309,13 @@ Namespace C1.Win.C1FlexGrid
         ''' <summary>
         ''' The corner of the selection opposite the cursor cell.
         ''' </summary>
-        Public ReadOnly Property RowSel As Integer
+        Public Property RowSel As Integer
             Get
                 Return mRowSel
             End Get
+            Set(ByVal value As Integer)
+                SelectRange(mRow, mCol, value, mColSel)
+            End Set
         End Property
 
         Public ReadOnly Property ColSel As Integer
