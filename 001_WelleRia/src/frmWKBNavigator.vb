@@ -123,7 +123,7 @@ Friend Class frmWKBNavigator
         On Error Resume Next
         ' Row 0 is the header row and is kept. Every data row below it is removed.
         Grid.Rows.RemoveRange(1, Grid.Rows.Count - 1)
-        Grid.Cols.Count = 5
+        Grid.Cols.Count = 6
         '
         Grid.Rows(0).Item(colBookName) = aaMsg(2042, "Workbook", False)
         Grid.Rows(0).Item(colSheetName) = aaMsg(2043, "Worksheet", False)
@@ -490,6 +490,7 @@ NextBook:
             End If
         Next
         If bInserting Then
+            snewSheet = sdstSheet
             AddinModule.ExcelApp.Workbooks.Item(sdstBook).Worksheets(snewSheet).UsedRange.Columns().autofit()
         End If
         xlAddinStatus = 0
@@ -559,7 +560,7 @@ NextBook:
             If wksDstSheet.UsedRange.Rows.Count = 1 And wksDstSheet.UsedRange.Columns().Count = 1 Then
                 dstRange = "A1"
             Else
-                dstRange = xlMakeCellRange(wksDstSheet.UsedRange.Rows().Count + 1, 1)
+                dstRange = xlMakeCellRange(wksDstSheet.UsedRange.Rows().Count + wksDstSheet.UsedRange.Row, 1)
             End If
         Else
             dstRange = "A1"
@@ -582,7 +583,10 @@ NextBook:
                           ByVal dstSheet As String, _
                           ByVal dstSheetAnchor As String)
         '
+        Dim nSheets As Integer
+        nSheets = AddinModule.ExcelApp.Workbooks.Item(dstBook).Worksheets.Count
         CopySheet(srcBook, srcSheet, dstBook, dstSheet, dstSheetAnchor)
+        If AddinModule.ExcelApp.Workbooks.Item(dstBook).Worksheets.Count = nSheets Then Exit Sub
         '
         ' Now delete the original
         '
@@ -1106,7 +1110,7 @@ PrintError:
         ' A protected sheet is toggled to unprotected, and an unprotected sheet to protected with
         ' contents and drawing objects. Failures are reported but still lead to the reload.
         If ThisSheet.ProtectContents Then
-            ThisSheet.Protect(DrawingObjects:=False, Contents:=False)
+            ThisSheet.Unprotect()
             If Err.Number Then
                 jwMsgBox(aaMsg(2529, "Unable to disable protection for the specified worksheet. It may require a password.", False), True)
             End If
@@ -1224,13 +1228,13 @@ PrintError:
         Me.Hide()
         xlSetFocus()
         On Error Resume Next
-        ' Always closes the first book. If a close is cancelled, the first book's path is
+        ' Always closes the first book. If a close is cancelled, the first book's name is
         ' unchanged and the loop stops instead of repeating.
         While AddinModule.ExcelApp.Workbooks.Count > 0
-            OldBook = AddinModule.ExcelApp.Workbooks.Item(1).Path
+            OldBook = AddinModule.ExcelApp.Workbooks.Item(1).Name
             AddinModule.ExcelApp.Workbooks.Item(1).Close()
             If Err.Number <> 0 Then Exit While
-            If OldBook = AddinModule.ExcelApp.Workbooks.Item(1).Path Then Exit While
+            If OldBook = AddinModule.ExcelApp.Workbooks.Item(1).Name Then Exit While
         End While
         LoadSheets()
         SelectSheet("", "?")
@@ -1301,7 +1305,7 @@ PrintError:
         ' The toggle depends only on ProtectStructure. Unprotecting clears both structure and
         ' window protection, and protecting sets both.
         If Book.ProtectStructure Then
-            Book.Protect(Structure:=False, Windows:=False)
+            Book.Unprotect()
             If Err.Number Then
                 jwMsgBox(aaMsg(2526, "Unable to disable protection for the specified workbook. It may require a password.", False), True)
             End If
