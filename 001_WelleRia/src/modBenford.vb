@@ -147,11 +147,10 @@ Module modBenford
         '(Drop the sign)
         absV = Math.Abs(v)
 
-        ' CInt rounds to the nearest integer with halves to even, so 12.70 gives 13 and 12.50
-        ' gives 12. Values beyond Integer range raise OverflowException.
+        ' Fix drops the cents without rounding, so 12.70 and 12.50 both give 12, at any size.
         If bChopCents Then
             '(If bChopCents then drop the centavos from the total)
-            absV = CInt(absV)
+            absV = Fix(absV)
             s = Format(absV, "#")
         Else
             s = Format(absV, "#.00")
@@ -173,7 +172,7 @@ Module modBenford
 
         If bChopCents Then
             '(If bChopCents then drop the centavos from the total)
-            absV = CInt(absV)
+            absV = Fix(absV)
             s = Format(absV, "#")
         Else
             s = Format(absV, "#.00")
@@ -505,6 +504,7 @@ Module modBenford
             BenfordProfileGrandTotal = BenfordProfileGrandTotal + v
 
             'set bucket to the first band containing v
+            bucket = 0
             For band = 1 To nBenfordStrataBands
                 ' Both ends are inclusive, and bands are checked in order. A value equal to a
                 ' shared boundary therefore goes to the lower band.
@@ -515,8 +515,10 @@ Module modBenford
                 End If
             Next band
 
-            BenfordProfile(bucket).lCnt = BenfordProfile(bucket).lCnt + 1
-            BenfordProfile(bucket).vAmt = BenfordProfile(bucket).vAmt + v
+            If bucket > 0 Then
+                BenfordProfile(bucket).lCnt = BenfordProfile(bucket).lCnt + 1
+                BenfordProfile(bucket).vAmt = BenfordProfile(bucket).vAmt + v
+            End If
         Next j
     End Sub
     Public Sub benfordFirstDigitTest(ByVal Subset As Integer)
@@ -603,8 +605,12 @@ Module modBenford
         For r = benSubset(Subset).startRow To endR
             v = Math.Abs(Amt(r))
             i = benFirstTwoDigits(v)
-            benDigitc(i) = benDigitc(i) + 1
-            rcnt = rcnt + 1
+            If i < 10 Then
+                nBenfordExcluded = nBenfordExcluded + 1
+            Else
+                benDigitc(i) = benDigitc(i) + 1
+                rcnt = rcnt + 1
+            End If
         Next r
 
 
@@ -636,8 +642,12 @@ Module modBenford
         For r = benSubset(Subset).startRow To endR
             v = Math.Abs(Amt(r))
             i = benFirstThreeDigits(v)
-            benDigitc(i) = benDigitc(i) + 1
-            rcnt = rcnt + 1
+            If i < 100 Then
+                nBenfordExcluded = nBenfordExcluded + 1
+            Else
+                benDigitc(i) = benDigitc(i) + 1
+                rcnt = rcnt + 1
+            End If
         Next r
 
         'Loop through 100 through 999
