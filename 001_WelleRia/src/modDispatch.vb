@@ -541,7 +541,7 @@ Module modDispatch
 									On Error Resume Next
 									' An answer of "0", the default, leaves the cells unchanged.
 									fileName = InputBox(aaMsg(3157, "Desired column width?", False), aaMsg(3158, "Add leading zeros", False), "0")
-									If fileName <> "0" Then
+									If fileName <> "0" AndAlso fileName <> "" Then
 										ExcelCellConversion.xlValuesToText(CInt(jwVal(fileName)))
 										ScriptEmitVBARunCommand(wordArray(1))
 									End If
