@@ -284,8 +284,9 @@ Module modExcelInternational
         Dim ret As String
         ' Maps invariant "." and "," to the symbols captured by SetLocaleInfo, one after the
         ' other.
-        ret = Replace(fmtString, ".", LocaleDecimalSymbol)
+        ret = Replace(fmtString, ".", Chr(0))
         ret = Replace(ret, ",", LocaleDigitGroupingSymbol)
+        ret = Replace(ret, Chr(0), LocaleDecimalSymbol)
         xlLocaleFormat = ret
     End Function
     Public Function xlLocaleDate(ByVal fmtString As String) As String
@@ -344,12 +345,12 @@ Module modExcelInternational
         If localeHyperlinkFunction = "" Then
             localeHyperlinkFunction = xlTranslateFunctionName("HYPERLINK")
         End If
-        ' No escaping is done. Example with a ";" list separator: HYPERLINK("a";"b").
+        ' Double quotes in the arguments are doubled. Example with a ";" list separator: HYPERLINK("a";"b").
         xlHyperlinkExpression = localeHyperlinkFunction & _
             localeFunctionOpenParen & _
-            localeFunctionOpenQuote & hAddy & localeFunctionCloseQuote & _
+            localeFunctionOpenQuote & Replace(hAddy, Chr(34), Chr(34) & Chr(34)) & localeFunctionCloseQuote & _
             localeListSeparator & _
-            localeFunctionOpenQuote & hText & localeFunctionCloseQuote & _
+            localeFunctionOpenQuote & Replace(hText, Chr(34), Chr(34) & Chr(34)) & localeFunctionCloseQuote & _
             localeFunctionCloseParen
 
 
