@@ -243,7 +243,7 @@ Module modFileSystemUtils
             ' opening tag on that same line is not returned.
             i = InStr(i, txt, vbCrLf, CompareMethod.Text) + 2
             Dim e As Integer = InStr(i, txt, "</" & Section & ">", CompareMethod.Text)
-            GetSectionFromText = Mid$(txt, i, e - i)
+            If e > 0 Then GetSectionFromText = Mid$(txt, i, e - i)
         End If
     End Function
     Public Function LoadTextFile(ByVal sFile As String, Optional ByVal Section As String = "", Optional ByVal bRemoveCRLF As Boolean = False) As String
@@ -273,7 +273,11 @@ Module modFileSystemUtils
             If i > 0 Then
                 i = InStr(i, txt, vbCrLf, CompareMethod.Text) + 2
                 E = InStr(1, txt, "</" & Section & ">", CompareMethod.Text)
-                txt = Mid$(txt, i, E - i)
+                If E > 0 Then
+                    txt = Mid$(txt, i, E - i)
+                Else
+                    txt = ""
+                End If
             Else
                 txt = ""
             End If
