@@ -169,9 +169,9 @@ exit_sub:
 
     Public Sub jwMsgBox(ByVal sPrompt As String, Optional bCenter As Boolean = True)
         sMsgBoxTitle = GetWhiteLabelAppName()
-        sMsgBoxPrompt = Replace(sPrompt, vbLf, "\n")
+        sMsgBoxPrompt = Replace(Replace(sPrompt, vbCrLf, vbLf), vbLf, "\n")
         ' A literal "\n" in the prompt becomes a CRLF line break.
-        sMsgBoxPrompt = Replace(sPrompt, "\n", vbCrLf)
+        sMsgBoxPrompt = Replace(sMsgBoxPrompt, "\n", vbCrLf)
         VB.Beep()
         Dim frmMsgBox As frmMsgBox = New frmMsgBox()
         If bCenter Then
@@ -181,6 +181,7 @@ exit_sub:
         End If
         ' Modal: this call blocks until the message box closes.
         frmMsgBox.ShowDialog()
+        frmMsgBox.Dispose()
     End Sub
 
     ''' <summary>
@@ -701,6 +702,7 @@ exit_sub:
         If frm.ShowDialog() = DialogResult.OK Then
             SelectList = gSelectedListItem
         End If
+        frm.Dispose()
     End Function
 
 #End Region
