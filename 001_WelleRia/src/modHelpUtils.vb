@@ -50,10 +50,10 @@ Module modHelpUtils
                 HelpIndex = New Collection
                 Dim aParts() As String
                 ' Element 0 is skipped. Only lines with exactly three comma fields count: in
-                ' "a,b,c", topic b maps to c. A repeated b makes Collection.Add throw.
+                ' "a,b,c", topic b maps to c. A repeated b keeps its first mapping.
                 For i = 1 To nUB
                     aParts = Split(aHelpIndex(i), ",")
-                    If aParts.GetUpperBound(0) = 2 Then
+                    If aParts.GetUpperBound(0) = 2 AndAlso Not HelpIndex.Contains(aParts(1)) Then
                         HelpIndex.Add(aParts(2), aParts(1))
                     End If
                 Next i
