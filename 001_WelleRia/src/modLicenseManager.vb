@@ -493,16 +493,17 @@ ErrorHandler:
         Dim args As String = "/m " & ChrW(34) & AppHKLM & ChrW(34) & " " & ChrW(34) & safePw & ChrW(34)
 
         Try
-            Dim p As New Process()
+            Using p As New Process()
 
-            p.StartInfo.UseShellExecute = True
-            p.StartInfo.Verb = "runas"
-            p.StartInfo.FileName = myPath
-            p.StartInfo.Arguments = args
+                p.StartInfo.UseShellExecute = True
+                p.StartInfo.Verb = "runas"
+                p.StartInfo.FileName = myPath
+                p.StartInfo.Arguments = args
 
-            p.StartInfo.WindowStyle = ProcessWindowStyle.Minimized
+                p.StartInfo.WindowStyle = ProcessWindowStyle.Minimized
 
-            p.Start()
+                p.Start()
+            End Using
 
         Catch ex As Exception
             MsgBox(ex.Message)
