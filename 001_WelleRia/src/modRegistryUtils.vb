@@ -58,12 +58,12 @@ Module modRegistryUtils
         xlaGetSettingEX = ""
         Try
             Setting = GetRegistrySetting(Section, Key, "***MISSING***")
-            If Setting = "***MISSING***" Then
+            If TypeOf Setting Is String AndAlso CStr(Setting) = "***MISSING***" Then
                 ' with sUsername now being a domain\user name adminstrators
                 ' were unable to push settings using GPO var. Therefore the HKLM key is
                 ' change to blank if xlaOptionsServer is not set.
                 Setting = GetRegistrySetting(Section, Key, "", HKLM)
-                If Setting = "" Then
+                If TypeOf Setting Is String AndAlso CStr(Setting) = "" Then
                     Setting = oDefault
                 End If
             End If
@@ -214,14 +214,17 @@ Module modRegistryUtils
             If RegHive = HKCU Then
                 oRegRoot = Registry.CurrentUser.OpenSubKey(AppHKCU, True)
             Else
-                oRegRoot = Registry.LocalMachine.OpenSubKey(AppHKCU, True)
+                oRegRoot = Registry.LocalMachine.OpenSubKey(AppHKLM, True)
             End If
             If oRegRoot Is Nothing Then
                 Exit Sub
             End If
 
-            oRegRoot.DeleteSubKey(Section)
-            oRegRoot.Close()
+            Try
+                oRegRoot.DeleteSubKey(Section)
+            Finally
+                oRegRoot.Close()
+            End Try
         Catch ex As Exception
             If RegHive = HKCU Then
                 DebugPrint("*** Exception for DeleteRegistrySettingSection: HKCU\" & Section & " " & ex.Message)
@@ -363,8 +366,11 @@ Module modRegistryUtils
         Else
             'Dont make it 0
             If gStatusFrequency = 0 Then
-                ' A stored 0 leaves the cache at 0, so the registry is read again on every call.
+                ' A stored 0 falls back to the default of 50.
                 gStatusFrequency = CInt(jwVal(xlaGetSetting("Settings", "StatusFrequency", 50)))
+                If gStatusFrequency = 0 Then
+                    gStatusFrequency = 50
+                End If
             End If
             xlaStatusFrequency = gStatusFrequency
         End If
