@@ -53,6 +53,7 @@ Module modSettings
             End If
 
         End With
+        Frm.Dispose()
 
 
     End Sub
