@@ -318,7 +318,6 @@ CleanUp:
                         frm.cmb5SortCol.SelectedIndex = GetMostRecentComboboxIndex(frm, frm.cmb5SortCol)
                         If frm.cmb5SortCol.SelectedIndex > 0 Then
                             frm.cmb6SortCol.SelectedIndex = GetMostRecentComboboxIndex(frm, frm.cmb6SortCol)
-                            frm.cmb6SortCol.SelectedIndex = 0
                         End If
                     End If
                 End If
