@@ -303,7 +303,7 @@ Module modVBA
         ' Names and type codes alternate, e.g. a numeric "Qty" and a text "Note" give Array("Qty",
         ' "N", "Note", "T").
         For i = 1 To iCnt - 1
-            ScriptEmit("""" & aColTemp(i) & """" & ", ")
+            ScriptEmit("""" & EscapeVBQuotes(aColTemp(i)) & """" & ", ")
             ScriptEmit("""" & aColTypeTemp(i) & """")
             If i < iCnt - 1 Then ScriptEmit(", ")
         Next i
@@ -363,7 +363,7 @@ Module modVBA
         ScriptEmit(ScriptCleanObjectName(THISAPP) & "RequiredColumns = Array(")
 
         For i = 1 To iCnt - 1
-            ScriptEmit("""" & aColTemp(i) & """" & ", ")
+            ScriptEmit("""" & EscapeVBQuotes(aColTemp(i)) & """" & ", ")
             ScriptEmit("""" & aColTypeTemp(i) & """")
             If i < iCnt - 1 Then ScriptEmit(", ")
         Next i
@@ -621,39 +621,39 @@ L0:
                 ' 2) reads option 3. When that option is set, False is passed as the third
                 ' argument.
                 If frm.optPrimarySort(1) Then
-                    ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".SortColumn " + errMsgB + "1, """ & x.Text & """, False" + errMsgE)
+                    ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".SortColumn " + errMsgB + "1, """ & EscapeVBQuotes(x.Text) & """, False" + errMsgE)
                 Else
-                    ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".SortColumn " + errMsgB + "1, """ & x.Text & """" + errMsgE)
+                    ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".SortColumn " + errMsgB + "1, """ & EscapeVBQuotes(x.Text) & """" + errMsgE)
                 End If
             ElseIf x.Name = "cmbSSortCol" Then
                 If frm.optPrimarySort(3) Then
-                    ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".SortColumn " + errMsgB + "2, """ & x.Text & """, False" + errMsgE)
+                    ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".SortColumn " + errMsgB + "2, """ & EscapeVBQuotes(x.Text) & """, False" + errMsgE)
                 Else
-                    ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".SortColumn " + errMsgB + "2, """ & x.Text & """" + errMsgE)
+                    ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".SortColumn " + errMsgB + "2, """ & EscapeVBQuotes(x.Text) & """" + errMsgE)
                 End If
             ElseIf x.Name = "cmbTSortCol" Then
                 If frm.optPrimarySort(5) Then
-                    ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".SortColumn " + errMsgB + "3, """ & x.Text & """, False" + errMsgE)
+                    ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".SortColumn " + errMsgB + "3, """ & EscapeVBQuotes(x.Text) & """, False" + errMsgE)
                 Else
-                    ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".SortColumn " + errMsgB + "3, """ & x.Text & """" + errMsgE)
+                    ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".SortColumn " + errMsgB + "3, """ & EscapeVBQuotes(x.Text) & """" + errMsgE)
                 End If
             ElseIf x.Name = "cmb4SortCol" Then
                 If frm.optPrimarySort(7) Then
-                    ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".SortColumn " + errMsgB + "4, """ & x.Text & """, False" + errMsgE)
+                    ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".SortColumn " + errMsgB + "4, """ & EscapeVBQuotes(x.Text) & """, False" + errMsgE)
                 Else
-                    ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".SortColumn " + errMsgB + "4, """ & x.Text & """" + errMsgE)
+                    ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".SortColumn " + errMsgB + "4, """ & EscapeVBQuotes(x.Text) & """" + errMsgE)
                 End If
             ElseIf x.Name = "cmb5SortCol" Then
                 If frm.optPrimarySort(9) Then
-                    ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".SortColumn " + errMsgB + "5, """ & x.Text & """, False" + errMsgE)
+                    ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".SortColumn " + errMsgB + "5, """ & EscapeVBQuotes(x.Text) & """, False" + errMsgE)
                 Else
-                    ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".SortColumn " + errMsgB + "5, """ & x.Text & """" + errMsgE)
+                    ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".SortColumn " + errMsgB + "5, """ & EscapeVBQuotes(x.Text) & """" + errMsgE)
                 End If
             ElseIf x.Name = "cmb6SortCol" Then
                 If frm.optPrimarySort(11) Then
-                    ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".SortColumn " + errMsgB + "6, """ & x.Text & """, False" + errMsgE)
+                    ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".SortColumn " + errMsgB + "6, """ & EscapeVBQuotes(x.Text) & """, False" + errMsgE)
                 Else
-                    ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".SortColumn " + errMsgB + "6, """ & x.Text & """" + errMsgE)
+                    ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".SortColumn " + errMsgB + "6, """ & EscapeVBQuotes(x.Text) & """" + errMsgE)
                 End If
             Else
                 ScriptEmitLine(ScriptCleanObjectName(THISAPP) & "Form." & x.Name & ".Text = """ & Replace(x.Text, """", """""") & """")
@@ -761,7 +761,7 @@ L0:
 
                 Case "DateTimePicker"
                     Dim dtp = CType(x, DateTimePicker)
-                    ScriptEmitLine(ScriptCleanObjectName(THISAPP) & "Form." & x.Name & ".Value = #" & Format(dtp.Value, "M/d/yyyy hh:mm") & "#")
+                    ScriptEmitLine(ScriptCleanObjectName(THISAPP) & "Form." & x.Name & ".Value = #" & dtp.Value.ToString("M/d/yyyy HH:mm", System.Globalization.CultureInfo.InvariantCulture) & "#")
 
                 Case "Label"
                     If Left(x.Name, 3) = "txt" Then
