@@ -338,9 +338,9 @@ Class clsRegisterOfficeCOMAddin
                 optionsKey.Close()
                 Return -1
             End If
-            ' InStr matches a substring, so an entry whose text merely contains ProgId also counts
-            ' as this add-in's slot.
-            If InStr(1, st, ProgId) > 0 Then
+            ' InStr matches the quoted ProgId, so an entry for a longer ProgId that merely contains
+            ' ProgId does not count as this add-in's slot.
+            If InStr(1, st, """" & ProgId & """") > 0 Then
                 optionsKey.Close()
                 Return 0
             End If
@@ -349,7 +349,7 @@ Class clsRegisterOfficeCOMAddin
                 If st = "" Then
                     Exit For
                 Else
-                    If InStr(1, st, ProgId) > 0 Then
+                    If InStr(1, st, """" & ProgId & """") > 0 Then
                         cnt = i
                         Exit For
                     End If
@@ -392,13 +392,13 @@ Class clsRegisterOfficeCOMAddin
     End Sub
 
     ''' <summary>
-    ''' Returns the lowest version from 9.0 to 20.0 that has an Excel key, or "0.0" if none does.
+    ''' Returns the highest version from 9.0 to 20.0 that has an Excel key, or "0.0" if none does.
     ''' "0.0" still yields Options paths under "0.0".
     ''' </summary>
     Private Function GetXlVersion() As String
         Dim kPath As String = ""
         Try
-            For i As Integer = 9 To 20
+            For i As Integer = 20 To 9 Step -1
                 kPath = GetHKLMSoftwareRootPath() & "\Microsoft\Office\" & i & ".0\Excel"
                 Dim excelOfficeKey As RegistryKey = Registry.LocalMachine.OpenSubKey(kPath, False)
                 If Not excelOfficeKey Is Nothing Then
