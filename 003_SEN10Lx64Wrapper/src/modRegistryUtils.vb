@@ -6,7 +6,7 @@ Module modRegistryUtils
     Public Const HKEY_LOCAL_MACHINE As Integer = &H80000002
     Public Const HKLM As Integer = &H80000002
     Public Const HKEY_CURRENT_USER As Integer = &H80000001
-    Public Const HKCU As Integer = &H80000002
+    Public Const HKCU As Integer = &H80000001
 
     Public AppHKCU As String = ""
     Public AppHKLM As String = ""
@@ -59,7 +59,7 @@ Module modRegistryUtils
         Try
             ' The marker tells an absent value from a stored empty one.
             oVal = GetRegistrySetting(Section, Key, "***MISSING***")
-            If oVal = "***MISSING***" Then
+            If TypeOf oVal Is String AndAlso oVal = "***MISSING***" Then
                 oVal = GetRegistrySetting(Section, Key, "")
                 ' Only an absent value falls back to oDefault. A stored empty string is returned
                 ' as "".
@@ -109,7 +109,7 @@ Module modRegistryUtils
                 regRoot = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(AppHKCU)
             End If
         Else
-            regRoot = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(AppHKCU, True)
+            regRoot = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(AppHKLM, True)
             If regRoot Is Nothing Then
                 regRoot = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(AppHKLM)
             End If
@@ -146,14 +146,16 @@ Module modRegistryUtils
         If RegHive = HKCU Then
             regRoot = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(AppHKCU, True)
         Else
-            regRoot = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(AppHKCU, True)
+            regRoot = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(AppHKLM, True)
         End If
         If regRoot Is Nothing Then Exit Sub
 
         ' DeleteSubKey throws if the section is absent or still has subkeys.
-        regRoot.DeleteSubKey(Section)
-
-        regRoot.Close()
+        Try
+            regRoot.DeleteSubKey(Section)
+        Finally
+            regRoot.Close()
+        End Try
 
     End Sub
 
