@@ -1427,7 +1427,7 @@ Public Class frmBenford
 
         Call Writer.wksNextRow()
 
-        Call Writer.wksFlush()
+        Call Writer.wksFlushEx()
 
         If chkCondensed.Checked = True Then
             BSheet.Range(xlMakeRange(j, 1, r, 1)).EntireRow.Hidden = True
@@ -1642,7 +1642,7 @@ Public Class frmBenford
 
         Call Writer.wksNextRow()
 
-        Call Writer.wksFlush()
+        Call Writer.wksFlushEx()
 
         If chkCondensed.Checked = True Then
             BSheet.Range(xlMakeRange(j, 1, r, 1)).EntireRow.Hidden = True
