@@ -821,6 +821,7 @@ Friend Class frmSampleSize
         Dim ThisSheet As Excel.Worksheet
 
         Target = xlCreateNewSheet("Sample Size", "", False, False, 30, Nothing)
+        If Target = "" Then Exit Sub
 
         ' The table goes to whatever sheet is active after the new sheet is created.
         ThisSheet = AddinModule.ExcelApp.ActiveSheet

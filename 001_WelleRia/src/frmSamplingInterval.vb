@@ -190,6 +190,7 @@ Friend Class frmSamplingInterval
         Dim RiskRow As Integer
 
         Cs = xlCreateNewSheet(aaMsg(2790, SettingsType))
+        If Cs = "" Then Return
 
         ' This relies on xlCreateNewSheet leaving the new sheet active.
         Dim NewSheet As Excel.Worksheet = AddinModule.ExcelApp.ActiveSheet
