@@ -387,7 +387,7 @@ Public Class frmBenford
         If nStrata > 0 Then
             Call xlScreenRefresh(True, False, False)
             If MsgBox(aaMsg(1877, "Warning: There are ", False) & nStrata & aaMsg(1878, " empty/blank cell values in column ", False) & lstColumns.Text & aaMsg(1879, ". Would you like to continue?", False), _
-                                       vbQuestion + vbYesNo + vbCritical, Nothing) <> vbYes Then
+                                       vbQuestion + vbYesNo, Nothing) <> vbYes Then
                 On Error Resume Next
                 xlDeleteSheet(BSheet)
                 wksSchema.Activate()

@@ -93,7 +93,7 @@ Public Class frmImportDB
                     ' After the last list entry there is nothing left to continue with, so only
                     ' the error message is shown.
                     If i < lstTables.Items.Count Then
-                        If MsgBox(aaMsg(2144, "An error occurred while importing ", False) & lstTables.Items(i - 1).ToString & vbCrLf & vbCrLf & aaMsg(2145, "Would you like to continue importing other items?", False), MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, aaMsg(1853, "Error", False)) = MsgBoxResult.No Then
+                        If MsgBox(aaMsg(2144, "An error occurred while importing ", False) & lstTables.Items(i - 1).ToString & vbCrLf & vbCrLf & aaMsg(2145, "Would you like to continue importing other items?", False), MsgBoxStyle.YesNo Or MsgBoxStyle.Question, aaMsg(1853, "Error", False)) = MsgBoxResult.No Then
                             Exit For
                         Else
                             ' Jumps to the Next so that a failed table adds nothing to the row

@@ -99,7 +99,7 @@ IGNOREGRIDEXTENDERROR:
         Dim CancelDialog As MsgBoxResult
         ' Confirmation is asked only when the results have not been written yet.
         If Not bSaved Then
-            CancelDialog = MsgBox(aaMsg(2428, "You have not saved the results. Are you sure that you want to cancel?", False), MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question)
+            CancelDialog = MsgBox(aaMsg(2428, "You have not saved the results. Are you sure that you want to cancel?", False), MsgBoxStyle.YesNo + MsgBoxStyle.Question)
             If (CancelDialog = MsgBoxResult.No) Then Exit Sub
         End If
         ScriptEmitButtonClick("Cancel")
