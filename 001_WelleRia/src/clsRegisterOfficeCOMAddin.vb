@@ -331,7 +331,7 @@ Friend Class clsRegisterOfficeCOMAddin
 
     ''' <summary>
     ''' This returns 0 for OPEN, n for OPENn, and -1 when the key is missing or no entry holds the
-    ''' ProgId. The match is a substring test, so the value may also hold the /A switch and quotes.
+    ''' ProgId. The match looks for the quoted ProgId, so the value may also hold the /A switch.
     ''' </summary>
     Private Function FindAddinSlot() As Int32
         Dim slotIndex As Int32 = -1
@@ -348,7 +348,7 @@ Friend Class clsRegisterOfficeCOMAddin
                 Return slotIndex
             End If
             ' InStr is 1-based, so any match returns a value greater than 0.
-            If InStr(1, openValue, ProgId) > 0 Then
+            If InStr(1, openValue, """" & ProgId & """") > 0 Then
                 regKey.Close()
                 slotIndex = 0
                 Return slotIndex
@@ -358,7 +358,7 @@ Friend Class clsRegisterOfficeCOMAddin
                 If openValue = "" Then
                     Exit For
                 End If
-                If InStr(1, openValue, ProgId) > 0 Then
+                If InStr(1, openValue, """" & ProgId & """") > 0 Then
                     slotIndex = index
                     Exit For
                 End If
@@ -398,7 +398,7 @@ Friend Class clsRegisterOfficeCOMAddin
     End Sub
 
     ''' <summary>
-    ''' Versions 9.0 to 16.0 are tried in ascending order, and the lowest one present is returned.
+    ''' Versions 16.0 to 9.0 are tried in descending order, and the highest one present is returned.
     ''' When none is found the result is "0.0", and the Options, Add-in Manager and language paths
     ''' then point under Office\0.0.
     ''' </summary>
@@ -407,7 +407,7 @@ Friend Class clsRegisterOfficeCOMAddin
         Try
             ' This depends on bOffice64 through GetHKLMSoftwareRootPath, so IsOffice64 must run
             ' first.
-            For i = 9 To 16
+            For i = 16 To 9 Step -1
                 regKeyName = GetHKLMSoftwareRootPath() & "\Microsoft\Office\" & i & ".0" & "\Excel"
                 Dim regKey As Microsoft.Win32.RegistryKey
                 regKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(regKeyName, False)
