@@ -1508,9 +1508,9 @@ SortToSheetError:
         For r = rFrom To rTo
             For c = cFrom To cTo
                 If r > 1 And ColTypes(c) = 3 Then
-                    oa(r, c) = xlFormatDate(v(r, c))
+                    oa(r - rFrom + 1, c - cFrom + 1) = xlFormatDate(v(r - rFrom + 1, c - cFrom + 1))
                 Else
-                    oa(r, c) = v(r, c)
+                    oa(r - rFrom + 1, c - cFrom + 1) = v(r - rFrom + 1, c - cFrom + 1)
                 End If
             Next c
         Next r
