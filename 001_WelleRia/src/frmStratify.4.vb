@@ -334,6 +334,7 @@ Partial Public Class frmStratify
     Private Sub cmdChartOptions_Click(sender As System.Object, e As System.EventArgs) Handles cmdChartOptions.Click
 
         Dim GroupIndex As Integer = lstTotals1.SelectedIndex
+        If GroupIndex < 0 Then Return
         Dim Column As Integer = wksSchema.ColumnNumber(lstTotals1.Items.Item(GroupIndex), True)
         Dim f As New frmStratifyChartOptions
         PositionForm(f, 0)
