@@ -69,6 +69,20 @@ Public Class AnalysisTests
         Assert.Equal({"Region|Amount", "East|12", "North|1", "West|5"}, Joined(ExcelFixture.SheetRows("Top 1 Amount From Sheet1")))
     End Sub
 
+    ''' <summary>Asking for more top items than there are rows keeps every row.</summary>
+    <Fact>
+    Public Sub TopItemsKeepEveryRowWhenFewerThanAsked()
+        ExcelFixture.NewBook({"Region", "Amount"}, {"East", 10}, {"West", 5}, {"North", 7})
+        RunForm("Top10", Sub(f)
+                             f.cmbPSortCol.Text = "None"
+                             f.cmbSSortCol.Text = "None"
+                             f.cmbTSortCol.Text = "Amount"
+                             f.optTop.Checked = True
+                             f.txtTop10.Text = "5"
+                         End Sub)
+        Assert.Equal({"Amount|Region", "10|East", "7|North", "5|West"}, Joined(ExcelFixture.SheetRows("Top 5 Amount From Sheet1")))
+    End Sub
+
     <Fact>
     Public Sub DuplicatesListRepeatedRowsAndADoubleClickLeadsBackToTheSourceRow()
         ExcelFixture.NewBook({"Region", "Amount"}, {"East", 10}, {"West", 5}, {"East", 10}, {"North", 1}, {"West", 3}, {"West", 3})
@@ -141,6 +155,20 @@ Public Class AnalysisTests
                                 f.Grid(3, 1) = 20 : f.Grid(3, 2) = 40
                             End Sub, "Stratify")
         Assert.Equal({"Strata #|>=|<|Count|Amount", "1|0|10|2|13", "2|10|20|2|27", "3|20|40|2|55", "< exceptions|||0|0", ">= exceptions|||1|45", "Totals|||7|140"},
+                     ExcelFixture.SheetRows("Stratified Sheet1").Select(Function(r) String.Join("|", r.Take(4)) & "|" & r(5)))
+    End Sub
+
+    ''' <summary>A text key falls in no band: it is not counted under the band of the row before it, only in the row count of the totals.</summary>
+    <Fact>
+    Public Sub StrataLeaveATextKeyOutOfTheBands()
+        ExcelFixture.NewBook({"Amount"}, {5}, {15}, {"n/a"}, {25})
+        RunForm("Stratify", Sub(f)
+                                f.lstTotals.Text = "Amount"
+                                f.Grid(1, 1) = 0 : f.Grid(1, 2) = 10
+                                f.Grid(2, 1) = 10 : f.Grid(2, 2) = 20
+                                f.Grid(3, 1) = 20 : f.Grid(3, 2) = 40
+                            End Sub, "Stratify")
+        Assert.Equal({"Strata #|>=|<|Count|Amount", "1|0|10|1|5", "2|10|20|1|15", "3|20|40|1|25", "< exceptions|||0|0", ">= exceptions|||0|0", "Totals|||4|45"},
                      ExcelFixture.SheetRows("Stratified Sheet1").Select(Function(r) String.Join("|", r.Take(4)) & "|" & r(5)))
     End Sub
 

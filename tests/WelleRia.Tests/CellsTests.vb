@@ -128,12 +128,12 @@ Public Class CellsTests
         Assert.Equal(New Object() {#3/5/2024#, Date.FromOADate(45000.5), "soon"}, Cells(ws, "A2", "A3", "A4"))
     End Sub
 
-    ''' <summary>The order chosen is day, month, year. The parse formats take two-digit years only ("y").</summary>
+    ''' <summary>The order chosen is day, month, year, with two- or four-digit years.</summary>
     <Fact>
     Public Sub CellTextToDatesReadsTheChosenOrder()
-        Dim ws As Excel.Worksheet = ExcelFixture.NewBook({"When"}, {"'5/3/24"}, {"'25/12/23"}, {"soon"})
-        RunJob("Sheet1!A2:A4", "ExcelCellConversion.xlTextValuesToDate")
-        Assert.Equal(New Object() {#3/5/2024#, #12/25/2023#, "soon"}, Cells(ws, "A2", "A3", "A4"))
+        Dim ws As Excel.Worksheet = ExcelFixture.NewBook({"When"}, {"'5/3/24"}, {"'25/12/23"}, {"soon"}, {"'1/2/2024"})
+        RunJob("Sheet1!A2:A5", "ExcelCellConversion.xlTextValuesToDate")
+        Assert.Equal(New Object() {#3/5/2024#, #12/25/2023#, "soon", #2/1/2024#}, Cells(ws, "A2", "A3", "A4", "A5"))
     End Sub
 
     <Fact>
@@ -141,6 +141,15 @@ Public Class CellsTests
         Dim ws As Excel.Worksheet = ExcelFixture.NewBook({"N"}, {"12.5"}, {" 7 "}, {"abc"})
         RunJob("Sheet1!A2:A4", "ExcelCellConversion.xlValuesToNumbers")
         Assert.Equal(New Object() {12.5, 7.0, "abc"}, Cells(ws, "A2", "A3", "A4"))
+    End Sub
+
+    ''' <summary>Blank cells stay blank, and a single selected cell of text keeps its text.</summary>
+    <Fact>
+    Public Sub CellsToNumbersKeepsBlankCellsAndUnreadableText()
+        Dim ws As Excel.Worksheet = ExcelFixture.NewBook({"N", "T"}, {"12.5", "abc"}, {Nothing, "x"}, {"7", "y"})
+        RunJob("Sheet1!A2:A4", "ExcelCellConversion.xlValuesToNumbers")
+        RunJob("Sheet1!B2", "ExcelCellConversion.xlValuesToNumbers")
+        Assert.Equal(New Object() {12.5, Nothing, 7.0, "abc"}, Cells(ws, "A2", "A3", "A4", "B2"))
     End Sub
 
     <Fact>

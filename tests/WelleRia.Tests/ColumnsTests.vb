@@ -130,6 +130,29 @@ Public Class ColumnsTests
         Assert.Equal({"First,Last,CombinedColumns", "Ann,Lee,Ann Lee", "Bo,Kim,Bo Kim"}, ExcelFixture.Lines(ws))
     End Sub
 
+    ''' <summary>A debit cell holding text stops the command with a message, so no row gets another row's value.</summary>
+    <Fact>
+    Public Sub CombineColumnsInDebitModeWritesNothingWhenADebitCellHoldsText()
+        Dim ws As Excel.Worksheet = ExcelFixture.NewBook({"Debit", "Credit"}, {10, Nothing}, {"n/a", 30})
+        Dim f As Form = Load("CombineColumns")
+        Dim texts As List(Of String) = Nothing
+        ExcelFixture.OnUi(Sub()
+                              Using boxes As New TestSupport.MessageBoxAnswerer()
+                                  Dim vba As Object = ExcelFixture.Vba()
+                                  vba.SelectListItem("lstColumns", "Debit")
+                                  ExcelFixture.Find(Of Button)(f, "cmdAdd").PerformClick()
+                                  vba.SelectListItem("lstColumns", "Credit")
+                                  ExcelFixture.Find(Of Button)(f, "cmdAdd").PerformClick()
+                                  ExcelFixture.Find(Of CheckBox)(f, "chkDebits").Checked = True
+                                  vba.FormExecute()
+                                  texts = boxes.Texts
+                              End Using
+                          End Sub)
+        ExcelFixture.CloseForms()
+        Assert.Single(texts)
+        Assert.Equal({"Debit,Credit", "10,", "n/a,30"}, ExcelFixture.Lines(ws))
+    End Sub
+
     <Fact>
     Public Sub ColumnPropertiesListsTheSelectedColumnsCells()
         Dim ws As Excel.Worksheet = ExcelFixture.NewBook({"Name", "Amount"}, {"a", 1.25}, {"b", 2})

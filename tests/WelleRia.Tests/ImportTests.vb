@@ -66,6 +66,25 @@ Public Class ImportTests
         Assert.DoesNotContain("Sheet1", sheets)
     End Sub
 
+    ''' <summary>A table without a column selection is imported whole, also after one that has a selection.</summary>
+    <Fact>
+    Public Sub OdbcTableWithoutAColumnSelectionImportsAllItsColumns()
+        CreateDataSource("Orders", {"Cy", 9})
+        CreateDataSource("Customers", {"Ann", 120}, {"Bob", 75})
+        ExcelFixture.NewBook({"x"})
+        ExcelFixture.OnUi(Sub()
+                              Dim vba As Object = ExcelFixture.Vba()
+                              Dim f As Object = vba.FormLoad("ImportODBC")
+                              vba.SelectListItem("lstDS", Dsn)
+                              f.AddColumns("Customers", "Name")
+                              vba.CheckListItem("lstTables", "Customers")
+                              vba.CheckListItem("lstTables", "Orders")
+                              vba.FormExecute()
+                          End Sub)
+        Assert.Equal({"Name", "Ann", "Bob"}, ExcelFixture.SheetRows("Customers").Select(Function(r) String.Join("|", r)))
+        Assert.Equal({"Name|Amount", "Cy|9"}, ExcelFixture.SheetRows("Orders").Select(Function(r) String.Join("|", r)))
+    End Sub
+
     <Fact>
     Public Sub FileListingOfAFolderAndItsSubFolders()
         Dim root As String = IO.Path.Combine(IO.Path.GetTempPath(), "listing-" & Guid.NewGuid().ToString("N"))

@@ -268,6 +268,18 @@ Public Class SheetsTests
         Assert.Equal({"Date,Month,Amount", "02/03/2024 00:00:00,2,2"}, Lines("Sheet1-February"))
     End Sub
 
+    ''' <summary>A row without a date goes on a sheet of its own, not on the sheet of another month.</summary>
+    <Fact>
+    Public Sub SplitSheetByDatePutsRowsWithoutADateOnABlankSheet()
+        ExcelFixture.NewBook({"Date", "Amount"}, {#1/15/2024#, 1}, {Nothing, 2}, {#1/20/2024#, 3})
+        Assert.Empty(RunForm("SplitSheetByDate", "", Sub(vba, frm)
+                                                         Ctl(frm, "optMonth").Checked = True
+                                                         vba.SelectListItem("lstColumns", "Date")
+                                                     End Sub))
+        Assert.Equal({"Date,Month,Amount", "01/15/2024 00:00:00,1,1", "01/20/2024 00:00:00,1,3"}, Lines("Sheet1-January"))
+        Assert.Equal({"Date,Month,Amount", ",,2"}, Lines("Sheet1-blank"))
+    End Sub
+
     <Fact>
     Public Sub SortToNewSheetWritesTheRowsInTheChosenOrder()
         ExcelFixture.NewBook({"Name", "Amount"}, {"a", 1}, {"b", 5}, {"c", 3})
