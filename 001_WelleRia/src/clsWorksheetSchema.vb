@@ -62,9 +62,9 @@ Friend Class clsWorksheetSchema
 '			Name of current worsheet, if no name is specified, the active sheet is used
 '			True is tags should be created if they do not already exist
 '	Outputs:	True if successful, with ExcelSheet object populated with all relevant information about the sheet
-' issue #76: don't do autofilter header stuff for Datawatch (parameter array indexing fails when looking for the header row)
+' don't do autofilter header stuff for Datawatch (parameter array indexing fails when looking for the header row)
 tryagain:
- modExcelUtils.xlaMaxRowCount = -1 ' issue #76: needed or autofilter header rows for Datawatch will think the row limit is 65535 for XL12 regardless of the actual graphics card being used
+ modExcelUtils.xlaMaxRowCount = -1 ' needed or autofilter header rows for Datawatch will think the row limit is 65535 for XL12 regardless of the actual graphics card being used
 		Dim nRowsUsed As Integer
 		Dim nColsUsed As Integer
 		nRowsUsed = 0
