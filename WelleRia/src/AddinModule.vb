@@ -182,8 +182,8 @@ Public Class AddinModule
         DebugPrint("[ =================== GetCustomUI." & ThisInstance & " RibbonID: " & RibbonID)
         ' The XML text itself is returned, not a file path. An empty string results when the
         ' ribbon template could not be built.
-        Dim XMLPath As String = GetRibbonXML(RibbonID)
-        Return XMLPath
+        Dim sRibbonXml As String = GetRibbonXML(RibbonID)
+        Return sRibbonXml
     End Function
     Public Sub RibbonLoaded(ByVal ooRibbon As Interop.IRibbonExtensibility.IRibbonUI)
         DebugPrint("[ =================== RibbonLoaded." & ThisInstance)
@@ -326,21 +326,21 @@ Public Class AddinModule
         DebugPrint("GetRibbonXML." & ThisInstance & "." & RibbonID)
         Dim fStr As String = FindLanguageFile("Ribbon")
         Dim iStr As String = ""
-        Dim fait As String
+        Dim sRibbonFile As String
         ' A Ribbon.xml in the user folder takes priority over the language-specific template. The
         ' template is read only when the user file yields no text.
-        fait = PathAppend(UserFolder(), "Ribbon.xml", "", "")  'Look for ribbon.xml file in user folder
-        iStr = LoadTextFile(fait, "", False)
+        sRibbonFile = PathAppend(UserFolder(), "Ribbon.xml", "", "")  'Look for ribbon.xml file in user folder
+        iStr = LoadTextFile(sRibbonFile, "", False)
         If iStr = "" Then
-            fait = fStr
-            iStr = LoadTextFile(fait, "", False)
+            sRibbonFile = fStr
+            iStr = LoadTextFile(sRibbonFile, "", False)
             If iStr = "" Then
-                DebugPrint("Error loading Ribbon XML from: " & fait)
+                DebugPrint("Error loading Ribbon XML from: " & sRibbonFile)
             Else
-                DebugPrint("Ribbon XML Loaded from: " & fait)
+                DebugPrint("Ribbon XML Loaded from: " & sRibbonFile)
             End If
         Else
-            DebugPrint("Ribbon XML Loaded from: " & fait)
+            DebugPrint("Ribbon XML Loaded from: " & sRibbonFile)
         End If
 
         ' The sequence "&39;" in the template is turned into an apostrophe.

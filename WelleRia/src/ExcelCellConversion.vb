@@ -94,14 +94,14 @@ Module ExcelCellConversion
                 End If
                 Select Case VB.TypeName(x)
                     Case "String"                           'Field is a string
-                        Dim str As Date
-                        str = jwToDate(x)
+                        Dim dteValue As Date
+                        dteValue = jwToDate(x)
                         ' jwToDateDefault marks text that jwToDate could not read; such cells keep
                         ' their text.
-                        If str <> jwToDateDefault Then
-                            v(row, col) = str
+                        If dteValue <> jwToDateDefault Then
+                            v(row, col) = dteValue
                             If Err.Number Then
-                                v = str
+                                v = dteValue
                             End If
                         End If
                     Case "Double"                           'Field is a double
@@ -243,16 +243,16 @@ Module ExcelCellConversion
                     End If
                     Select Case VB.TypeName(v2)
                         Case "String"                           'Field is a string
-                            Dim str As Date
+                            Dim dteValue As Date
                             ' Nothing as the provider means the current culture is used. A failed
                             ' parse raises an error, which is caught here, and the cell keeps its
                             ' text.
-                            str = Date.ParseExact(v2, aFormats, Nothing, Globalization.DateTimeStyles.None)
+                            dteValue = Date.ParseExact(v2, aFormats, Nothing, Globalization.DateTimeStyles.None)
                             If Err.Number Then
                                 strToDate = Err.Description
                                 Err.Clear()
                             Else
-                                v(row, col) = str
+                                v(row, col) = dteValue
                             End If
                         ' Numbers and real dates are left as they are.
                         Case "Double"                           'Field is a double

@@ -59,14 +59,14 @@ Friend Class clsMerge
 		Dim pSearchKey As String
 		Dim SensyScore As Integer
 		Dim JoinKey As clsSortColumns
-		Dim sSchemaod3 As clsWorksheetSchema
+		Dim oSortSchema As clsWorksheetSchema
 		Dim RowCount As Integer
 		Dim pvals(,) As Object
 		Dim svals(,) As Object
 		Dim sKeyCells As Object
 		Dim pNRows As Integer
 		Dim srow As Integer
-		Dim psenyrows As Integer
+		Dim sKeyRow As Integer
 		Dim nMatches As Integer
 		Dim pKey As String
 		
@@ -181,14 +181,14 @@ Friend Class clsMerge
 					pSearchKey = pCells(ik, 1)
 					
 					' now loop through all rows in s
-					psenyrows = 2
+					sKeyRow = 2
 					nMatches = 0
 					' nMatches is reset for each p row, so MaxMatches limits matches per p row.
 					' RowCount limits the total output to xlaMaxRows(). A MaxMatches of zero or
 					' less writes nothing.
-					Do While psenyrows <= srow And Not bStatusCancel() And RowCount < xlaMaxRows() And nMatches < MaxMatches
-						If Not (sKeyCells(psenyrows, 1) Is Nothing) Then
-							pKey = sKeyCells(psenyrows, 1)
+					Do While sKeyRow <= srow And Not bStatusCancel() And RowCount < xlaMaxRows() And nMatches < MaxMatches
+						If Not (sKeyCells(sKeyRow, 1) Is Nothing) Then
+							pKey = sKeyCells(sKeyRow, 1)
 							SensyScore = matchLD(pSearchKey, pKey)
 							
 							' Both bounds are inclusive. With a lower bound of 0 and an upper
@@ -215,7 +215,7 @@ Friend Class clsMerge
 								
 								' write out the scol vals
 								For j = 1 To sCols.nColumns
-									colVals(ColToWrite) = svals(j, psenyrows)
+									colVals(ColToWrite) = svals(j, sKeyRow)
 									ColToWrite = ColToWrite + 1
 								Next j
 								
@@ -228,13 +228,13 @@ Friend Class clsMerge
 						' Every 1000 s rows, events are processed so a cancel request is seen.
 						' Exit Do leaves only the inner loop, and the check after ik advances
 						' leaves the outer loop.
-						If psenyrows Mod 1000 = 0 Then
+						If sKeyRow Mod 1000 = 0 Then
 							Call modForms.adDoEvents(-1)
 							If bStatusCancel() Then
 								Exit Do
 							End If
 						End If
-						psenyrows = psenyrows + 1
+						sKeyRow = sKeyRow + 1
 					Loop
 				End If
 				ik = ik + 1
@@ -249,11 +249,11 @@ Friend Class clsMerge
 			JoinKey = New clsSortColumns
 			' The written rows are re-read and sorted on column 3, the Difference column.
 			Call JoinKey.Add(3, 1, "", "")
-			sSchemaod3 = New clsWorksheetSchema
-			If sSchemaod3.Init("", "", False, True, True) Then
-				Call sSchemaod3.Sort((JoinKey), False, Nothing, False)
+			oSortSchema = New clsWorksheetSchema
+			If oSortSchema.Init("", "", False, True, True) Then
+				Call oSortSchema.Sort((JoinKey), False, Nothing, False)
 			End If
-			sSchemaod3 = Nothing
+			oSortSchema = Nothing
 			
 			' A cancelled run still reaches this point and returns True with partial, sorted
 			' output.

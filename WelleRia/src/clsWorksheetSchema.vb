@@ -344,7 +344,7 @@ InitError:
         ' Excel counts formatted but empty cells in UsedRange, so its last row may hold no values.
         oCells = Sheet.Range(xlMakeRange(iLastUsedRow, 1, iLastUsedRow, iLastUsedCol)).Value
         Dim i As Integer
-        Dim ilmc As Integer
+        Dim reply As Integer
         Dim blastrowempty As Boolean
         blastrowempty = True
         If iLastUsedCol = 1 Then
@@ -367,13 +367,13 @@ InitError:
 
                 ' In quiet mode, trailing blank rows are removed without asking.
                 If Not bQuiet Then
-                    ilmc = MsgBox(aaMsg(2715, "Warning: The bottom of the sheet named ", False) & Sheet.name & aaMsg(2716, " contains one or more blank rows", False) & " " & aaMsg(2852, "ending at row: ", False) & iLastUsedRow & " " & aaMsg(2905, "These trailing blank rows may cause problems when processing your data and should probably be deleted.", False) & vbLf & vbLf & _
+                    reply = MsgBox(aaMsg(2715, "Warning: The bottom of the sheet named ", False) & Sheet.name & aaMsg(2716, " contains one or more blank rows", False) & " " & aaMsg(2852, "ending at row: ", False) & iLastUsedRow & " " & aaMsg(2905, "These trailing blank rows may cause problems when processing your data and should probably be deleted.", False) & vbLf & vbLf & _
                         aaMsg(2946, "Would you like to remove them now?", False), MsgBoxStyle.YesNo, aaMsg(1824, "Confirm", False))
                 Else
-                    ilmc = MsgBoxResult.Yes
+                    reply = MsgBoxResult.Yes
                 End If
 
-                If ilmc = MsgBoxResult.Yes Then
+                If reply = MsgBoxResult.Yes Then
                     xlRemoveBlankRows(Sheet, True, False)
                     bRetry = True
                     ' False together with bRetry tells Init to start over instead of failing.

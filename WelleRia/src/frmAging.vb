@@ -968,13 +968,13 @@ Public Class frmAging
         Dim Top As Integer
         Dim Width As Integer
         Dim Height As Integer
-        Dim px8 As String
+        Dim sXAxisRef As String
         Dim [cObj] As Excel.ChartObject
         Dim PanePositionString As String
 
         If Not chkChart.Checked Then Exit Sub
 
-        px8 = "='" & Sheet.Name & "'!" & rngXLabels
+        sXAxisRef = "='" & Sheet.Name & "'!" & rngXLabels
         PanePositionString = xlMakeCellRange(r, 1)
 
         Top = Sheet.Range(PanePositionString).Top
@@ -996,7 +996,7 @@ Public Class frmAging
             .SetSourceData(Sheet.Range(rngData(1)), Excel.XlRowCol.xlColumns)
 
             .SeriesCollection(1).name = legData(1)
-            .SeriesCollection(1).XValues = px8
+            .SeriesCollection(1).XValues = sXAxisRef
 
             ' The parameter c is reused as the series index. Series 1 came from SetSourceData, so
             ' extra series start at 2.

@@ -1024,7 +1024,7 @@ NoFileSelect:
     End Sub
 
     Private Sub ParseNodeCmd(ByVal ext As String, ByRef Cmd As String, ByRef fil As String, ByRef Param As String)
-        Dim rtycmd As String = ""
+        Dim sMethod As String = ""
 
         ' The key has the form "file!method args". For "...\Tool.xls!DoIt 5" this gives fil
         ' "...\Tool.xls", Cmd "DoIt" and Param "5". Callers pass the command as the second
@@ -1042,9 +1042,9 @@ NoFileSelect:
             Cmd = Replace(Cmd, "[", "")
             Cmd = Replace(Cmd, "]", "")
         Else
-            SplitNVP(Cmd, " ", rtycmd, Param)
+            SplitNVP(Cmd, " ", sMethod, Param)
 
-            If rtycmd <> "" Then Cmd = rtycmd
+            If sMethod <> "" Then Cmd = sMethod
         End If
 
     End Sub

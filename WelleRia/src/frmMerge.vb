@@ -42,22 +42,22 @@ Public Class frmMerge
         ReDim RequiredFields(modExcelUtils.xlaMaxCols)
 
         'get the pmt and secondary sheet for the merge
-        Dim wixinfo() As String
+        Dim aReplayParams() As String
         ' The replay parameters are "workbook path|sheet name". If the workbook opens but the
         ' sheet cannot be activated, control falls through to prompting the user.
         If gMacroFormParameters <> "" Then
-            wixinfo = modStringUtils.ParseString(gMacroFormParameters, "|", 2)
+            aReplayParams = modStringUtils.ParseString(gMacroFormParameters, "|", 2)
             Dim sWb As Excel.Workbook = Nothing
             Err.Clear()
-            If xlIsWorkbookOpen(modFileSystemUtils.FileNameOf(wixinfo(1)), modFileSystemUtils.PathOf(wixinfo(1))) Then
-                sWb = AddinModule.ExcelApp.Workbooks.Item(modFileSystemUtils.FileNameOf(wixinfo(1)))
+            If xlIsWorkbookOpen(modFileSystemUtils.FileNameOf(aReplayParams(1)), modFileSystemUtils.PathOf(aReplayParams(1))) Then
+                sWb = AddinModule.ExcelApp.Workbooks.Item(modFileSystemUtils.FileNameOf(aReplayParams(1)))
             Else
-                sWb = AddinModule.ExcelApp.Workbooks.Open(wixinfo(1))
+                sWb = AddinModule.ExcelApp.Workbooks.Open(aReplayParams(1))
                 If Err.Number Then GoTo sget
             End If
             If Not sWb Is Nothing Then
                 Err.Clear()
-                sWb.Worksheets(wixinfo(2)).Activate()
+                sWb.Worksheets(aReplayParams(2)).Activate()
                 If Err.Number = 0 Then GoTo sset
             End If
         End If

@@ -55,14 +55,14 @@ Friend Class frmSamplingInterval
 
         Dim Col As Integer
         Dim Vals As Object
-        Dim Summi As Integer
+        Dim nLastVal As Integer
         Col = wksSchema.ColumnNumber(Amt, True)
         Vals = wksSchema.ColumnValues(Col, 0, 0)
-        Summi = UBound(Vals)
+        nLastVal = UBound(Vals)
         Dim Sum As Double = 0
         ' Summing starts at element 2, so the first element returned for the column is not added.
         ' With fewer than two elements the population stays 0.
-        For x As Integer = 2 To Summi
+        For x As Integer = 2 To nLastVal
             Sum += Vals(x, 1)
         Next
         txtPopulation.Text = Format(Sum, xlLocaleFormat("#,##0.00"))

@@ -306,15 +306,15 @@ Public Class frmSummarize
                             Dim lastr As Long
                             Dim d As Object
                             Dim f As Object
-                            Dim fvf As String
+                            Dim sDateFunc As String
 
                             d = wksSchema.ColumnValues(wksSchema.ColumnNumber(cmbPivot.Text, True), 0, 0)
                             f = wksSchema.ColumnValues(wksSchema.ColumnNumber("f" & cmbPivot.Text, True), 0, 0)
                             ' Row 1 is the header. A cell that CDbl cannot convert fails its
                             ' statement under Resume Next, leaving that entry of f as it was read.
                             For lastr = 2 To wksSchema.nRows
-                                fvf = dFormat(cmbDateFuncs.SelectedIndex)
-                                Select Case fvf
+                                sDateFunc = dFormat(cmbDateFuncs.SelectedIndex)
+                                Select Case sDateFunc
                                 Case "q"
                                     f(lastr, 1) = DatePart(DateInterval.Quarter, Date.FromOADate(CDbl(d(lastr, 1))))
                                 Case "yyyy"
