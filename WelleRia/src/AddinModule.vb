@@ -182,8 +182,7 @@ Public Class AddinModule
         DebugPrint("[ =================== GetCustomUI." & ThisInstance & " RibbonID: " & RibbonID)
         ' The XML text itself is returned, not a file path. An empty string results when the
         ' ribbon template could not be built.
-        Dim sRibbonXml As String = GetRibbonXML(RibbonID)
-        Return sRibbonXml
+        Return GetRibbonXML(RibbonID)
     End Function
     Public Sub RibbonLoaded(ByVal ooRibbon As Interop.IRibbonExtensibility.IRibbonUI)
         DebugPrint("[ =================== RibbonLoaded." & ThisInstance)

@@ -59,8 +59,7 @@ Friend Class clsResourceStringTable
     End Sub
     Public Function m(ByVal sName As String) As String
 
-        Dim s As String = Variables.SubstituteVariables(sName)
-        m = s
+        m = Variables.SubstituteVariables(sName)
 
     End Function
 End Class

@@ -157,8 +157,7 @@ Friend Class frmBrowseDB
 
     Private Function ColumnName(ByVal colNo As Integer, ByVal grid As C1.Win.C1FlexGrid.C1FlexGrid) As String
         ' Row 0 is read as the header row, so this returns the caption shown above column colNo.
-        Dim sColName As String = grid.Rows(0)(colNo)
-        Return sColName
+        Return grid.Rows(0)(colNo)
     End Function
 
     Private Function FindColumnNameInColGrid(ByVal colName As String, ByVal colGrid As C1.Win.C1FlexGrid.C1FlexGrid) As Integer

@@ -65,8 +65,7 @@ Friend Class frmSettings
             Exit Sub
         End If
 
-        Dim sItem As String = AllTrim(lstFiles.Text)
-        SettingDesc = sItem
+        SettingDesc = AllTrim(lstFiles.Text)
         SettingFile = SettingDesc & "." & sType & THISAPPExt
         SettingPath = PathAppend(UserFolder(), "Settings", "", "")
         Settings = LoadTextFile(PathAppend(SettingPath, SettingFile, "", ""), "", False)
@@ -85,8 +84,7 @@ Friend Class frmSettings
             Exit Sub
         End If
 
-        Dim sItem As String = AllTrim(lstFiles.Text)
-        SettingDesc = sItem
+        SettingDesc = AllTrim(lstFiles.Text)
         SettingFile = SettingDesc & "." & SettingType & THISAPPExt
         SettingPath = PathAppend(UserFolder(), "Settings", "", "")
 
@@ -100,8 +98,7 @@ Friend Class frmSettings
             Exit Sub
         End If
 
-        Dim sItem As String = AllTrim(lstFiles.Text)
-        SettingDesc = sItem
+        SettingDesc = AllTrim(lstFiles.Text)
         SettingFile = SettingDesc & "." & SettingType & THISAPPExt
         SettingPath = PathAppend(UserFolder(), "Settings", "", "")
 
@@ -152,8 +149,7 @@ Friend Class frmSettings
             Exit Sub
         End If
 
-        Dim sItem As String = AllTrim(lstFiles.Text)
-        SettingDesc = sItem
+        SettingDesc = AllTrim(lstFiles.Text)
         SettingFile = SettingDesc & "." & SettingType & THISAPPExt
         SettingPath = PathAppend(UserFolder(), "Settings", "", "")
 

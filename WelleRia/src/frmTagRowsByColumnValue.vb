@@ -21,7 +21,7 @@ Public Class frmTagRowsByColumnValue
         Dim r As Integer
 
         ' Initialize returns False if either setup fails, and the dialog should then not be shown.
-        If Not adFormInitialize(CType(Me, Form), True) Then Return False
+        If Not adFormInitialize(Me, True) Then Return False
         If Not wksSchema.Init("", "", True, False, True) Then Return False
 
         ' The selected cell is stored so that the selection can be restored after tagging.
@@ -69,7 +69,7 @@ Public Class frmTagRowsByColumnValue
     ''' This runs for Finished, Cancel and closing from the title bar.
     ''' </summary>
     Private Sub Handle_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        Call adFormDispose(CType(Me, Form), True)
+        Call adFormDispose(Me, True)
     End Sub
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
         Me.DialogResult = Windows.Forms.DialogResult.Cancel
@@ -448,10 +448,10 @@ Public Class frmTagRowsByColumnValue
 
     End Sub
     Private Sub cmdSettings_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSettings.Click
-        Call ShowSettingsMenu(CType(Me, Form), SettingsType)
+        Call ShowSettingsMenu(Me, SettingsType)
     End Sub
     Public Sub EmitSettings(ByVal fil As String)
-        Call ScriptEmitFormSettings(CType(Me, Form), SettingsType, fil, "", True)
+        Call ScriptEmitFormSettings(Me, SettingsType, fil, "", True)
     End Sub
     Private Sub cmdHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdHelp.Click
         Call DisplayHelpTopic("")
@@ -486,7 +486,7 @@ Public Class frmTagRowsByColumnValue
         Dim comment As String
         comment = ""
 
-        Call ScriptEmitFormControls(CType(Me, Form), comment, False)
+        Call ScriptEmitFormControls(Me, comment, False)
 
         Call ScriptEmitButtonClick("Done")
 

@@ -1118,7 +1118,7 @@ DispatchError:
 				DebugPrint("CreateNewForm(" & frmName & "): New Form is Nothing")
 			Else
 				' Late-bound access to name, which is allowed here by Option Strict Off.
-				DebugPrint("CreateNewForm(" & frmName & "): New Form is " & CType(CreateNewForm, Object).name)
+				DebugPrint("CreateNewForm(" & frmName & "): New Form is " & CreateNewForm.name)
 			End If
 
 		Catch ex As Exception
