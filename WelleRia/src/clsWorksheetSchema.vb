@@ -2214,18 +2214,18 @@ SortToSheetError:
         Range(TagRng).Font.ColorIndex = xlaGetSetting("Settings", "FormatTaggedRowsForeground", 2, True)
         Range(TagRng).Interior.ColorIndex = xlaGetSetting("Settings", "FormatTaggedRowsBackground", 15, True)
         'Borders
-        Range(TagRng).Borders(-4131).LineStyle = br 'left border
-        Range(TagRng).Borders(-4131).Weight = Microsoft.Office.Interop.Excel.XlBorderWeight.xlThin
-        Range(TagRng).Borders(-4131).ColorIndex = linecolor
-        Range(TagRng).Borders(-4152).LineStyle = br 'right border
-        Range(TagRng).Borders(-4152).Weight = Microsoft.Office.Interop.Excel.XlBorderWeight.xlThin
-        Range(TagRng).Borders(-4152).ColorIndex = linecolor
-        Range(TagRng).Borders(-4160).LineStyle = br 'top border
-        Range(TagRng).Borders(-4160).Weight = Microsoft.Office.Interop.Excel.XlBorderWeight.xlThin
-        Range(TagRng).Borders(-4160).ColorIndex = linecolor
-        Range(TagRng).Borders(-4107).LineStyle = br 'bottom border
-        Range(TagRng).Borders(-4107).Weight = Microsoft.Office.Interop.Excel.XlBorderWeight.xlThin
-        Range(TagRng).Borders(-4107).ColorIndex = linecolor
+        Range(TagRng).Borders(Constants.xlLeft).LineStyle = br 'left border
+        Range(TagRng).Borders(Constants.xlLeft).Weight = Microsoft.Office.Interop.Excel.XlBorderWeight.xlThin
+        Range(TagRng).Borders(Constants.xlLeft).ColorIndex = linecolor
+        Range(TagRng).Borders(Constants.xlRight).LineStyle = br 'right border
+        Range(TagRng).Borders(Constants.xlRight).Weight = Microsoft.Office.Interop.Excel.XlBorderWeight.xlThin
+        Range(TagRng).Borders(Constants.xlRight).ColorIndex = linecolor
+        Range(TagRng).Borders(Constants.xlTop).LineStyle = br 'top border
+        Range(TagRng).Borders(Constants.xlTop).Weight = Microsoft.Office.Interop.Excel.XlBorderWeight.xlThin
+        Range(TagRng).Borders(Constants.xlTop).ColorIndex = linecolor
+        Range(TagRng).Borders(Constants.xlBottom).LineStyle = br 'bottom border
+        Range(TagRng).Borders(Constants.xlBottom).Weight = Microsoft.Office.Interop.Excel.XlBorderWeight.xlThin
+        Range(TagRng).Borders(Constants.xlBottom).ColorIndex = linecolor
 
         ' Restore hidden columns
         If Not ColumnList Is Nothing Then

@@ -747,9 +747,9 @@ Public Class frmAging
         End If
 
         If bTotals Then
-            Writer.wksFormatRow(Writer.wksRow, 1, 9 + Keys.nKeys, True, -4152, "")
+            Writer.wksFormatRow(Writer.wksRow, 1, 9 + Keys.nKeys, True, Excel.Constants.xlRight, "")
         Else
-            Writer.wksFormatRow(Writer.wksRow, 1, 3 + Keys.nKeys, True, -4152, "")
+            Writer.wksFormatRow(Writer.wksRow, 1, 3 + Keys.nKeys, True, Excel.Constants.xlRight, "")
         End If
         Writer.wksNextRow()
 
@@ -800,9 +800,9 @@ Public Class frmAging
                 Writer.wksWriteCell(Keys.nKeys + 8, 0, False)
                 Writer.wksWriteCell(Keys.nKeys + 9, 0, False)
             End If
-            Writer.wksFormatRow(Writer.wksRow, 1, 9 + Keys.nKeys, True, -4152, "")
+            Writer.wksFormatRow(Writer.wksRow, 1, 9 + Keys.nKeys, True, Excel.Constants.xlRight, "")
         Else
-            Writer.wksFormatRow(Writer.wksRow, 1, 3 + Keys.nKeys, True, -4152, "")
+            Writer.wksFormatRow(Writer.wksRow, 1, 3 + Keys.nKeys, True, Excel.Constants.xlRight, "")
         End If
         Writer.wksNextRow()
 
