@@ -14,20 +14,20 @@ Partial Public Class frmQBE
         ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".QBE.band = " & wksQBE(i).Band)
         ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".QBE.bItemsContaining = " & wksQBE(i).bItemsContaining)
         ' Text values are wrapped in double quotes as string literals.
-        ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".QBE.ItemsContaining = """ & Replace(wksQBE(i).ItemsContaining, """", """""") & """")
+        ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".QBE.ItemsContaining = """ & EscapeVBQuotes(wksQBE(i).ItemsContaining) & """")
         
         ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".QBE.bItemsEQ = " & wksQBE(i).bItemsEQ)
-        ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".QBE.ItemsEQ = """ & Replace(wksQBE(i).ItemsEQ, """", """""") & """")
+        ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".QBE.ItemsEQ = """ & EscapeVBQuotes(wksQBE(i).ItemsEQ) & """")
         
         ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".QBE.bItemsGE = " & wksQBE(i).bItemsGE)
-        ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".QBE.ItemsGE = """ & Replace(wksQBE(i).ItemsGE, """", """""") & """")
+        ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".QBE.ItemsGE = """ & EscapeVBQuotes(wksQBE(i).ItemsGE) & """")
         
         ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".QBE.bItemsLE = " & wksQBE(i).bItemsLE)
-        ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".QBE.ItemsLE = """ & Replace(wksQBE(i).ItemsLE, """", """""") & """")
+        ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".QBE.ItemsLE = """ & EscapeVBQuotes(wksQBE(i).ItemsLE) & """")
         
         ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".QBE.bItems0 = " & wksQBE(i).bItems0)
         ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".QBE.bItems0Trailing = " & wksQBE(i).bItems0Trailing)
-        ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".QBE.Items0Trailing = """ & Replace(wksQBE(i).Items0Trailing, """", """""") & """")
+        ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".QBE.Items0Trailing = """ & EscapeVBQuotes(wksQBE(i).Items0Trailing) & """")
         
         ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".QBE.bPositiveItems = " & wksQBE(i).bPositiveItems)
         ScriptEmitLine("o" & ScriptCleanObjectName(THISAPP) & ".QBE.bNegativeItems = " & wksQBE(i).bNegativeItems)

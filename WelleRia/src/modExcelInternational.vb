@@ -348,9 +348,9 @@ Module modExcelInternational
         ' Double quotes in the arguments are doubled. Example with a ";" list separator: HYPERLINK("a";"b").
         xlHyperlinkExpression = localeHyperlinkFunction & _
             localeFunctionOpenParen & _
-            localeFunctionOpenQuote & Replace(hAddy, Chr(34), Chr(34) & Chr(34)) & localeFunctionCloseQuote & _
+            localeFunctionOpenQuote & EscapeVBQuotes(hAddy) & localeFunctionCloseQuote & _
             localeListSeparator & _
-            localeFunctionOpenQuote & Replace(hText, Chr(34), Chr(34) & Chr(34)) & localeFunctionCloseQuote & _
+            localeFunctionOpenQuote & EscapeVBQuotes(hText) & localeFunctionCloseQuote & _
             localeFunctionCloseParen
 
 
