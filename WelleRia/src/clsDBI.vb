@@ -131,12 +131,7 @@ Class clsDBIAccess
     ''' There is no Try here, so errors reach the caller, which records them.
     ''' </summary>
     Function GetSchema(Optional ByVal schCollectionName As String = Nothing) As DataTable Implements clsDBI.GetSchema
-        Dim dt As DataTable
-        If schCollectionName Is Nothing Then
-            dt = oConn.GetSchema()
-        Else
-            dt = oConn.GetSchema(schCollectionName)
-        End If
+        Dim dt As DataTable = If(schCollectionName Is Nothing, oConn.GetSchema(), oConn.GetSchema(schCollectionName))
         Return dt
     End Function
 

@@ -94,8 +94,7 @@ Friend Class clsDBIMySQLOdbc
     ''' Not wrapped in Try, so provider errors reach the caller.
     ''' </summary>
     Public Function GetSchema(Optional ByVal schCollectionName As String = Nothing) As DataTable Implements clsDBI.GetSchema
-        Dim dt As DataTable
-        If schCollectionName Is Nothing Then dt = oConn.GetSchema() Else dt = oConn.GetSchema(schCollectionName)
+        Dim dt As DataTable = If(schCollectionName Is Nothing, oConn.GetSchema(), oConn.GetSchema(schCollectionName))
         Return dt
     End Function
 
