@@ -143,15 +143,15 @@ Friend Class clsMUS
     End Function
 
     ''' <summary>
-    ''' Applies the same formula as CalculateSamplingInterval, with the tolerable and expected rates
-    ''' in place of the amounts.
+    ''' Returns the sample size: the reliability factor divided by the tolerable rate less the
+    ''' expected rate times the expansion factor.
     ''' </summary>
     Public Function CalculateSampleSize(ByVal Risk As Double, ByVal TDR As Double, ByVal EER As Double) As Double
         On Error Resume Next
         Me.mRisk = Risk
         Me.mExpansionFactor = Me.ExpansionFactor(Me.mRisk)
         Me.mReliabilityFactor = Me.ReliabilityFactor(0, Me.mRisk)
-        Return (TDR - (EER * Me.mExpansionFactor)) / Me.mReliabilityFactor
+        Return Me.mReliabilityFactor / (TDR - (EER * Me.mExpansionFactor))
     End Function
 
     ''' <summary>
@@ -256,6 +256,7 @@ Friend Class clsMUS
         Dim ReliabilityIncrement As Double
         Dim StageIncrement As Double
         Dim m As Boolean
+        Dim bMisstatement As Boolean
         Dim s As String
         Dim s1 As String
         Dim wksX As Worksheet
@@ -287,7 +288,10 @@ Friend Class clsMUS
 
         'find Number of misstatements
         For i = 2 To Me.n
-            If bv(i, 1) > av(i, 1) Then
+            ' A value that can't be compared, such as text, leaves the flag False: no misstatement.
+            bMisstatement = False
+            bMisstatement = bv(i, 1) > av(i, 1)
+            If bMisstatement Then
                 MisstatementCount += 1
 
                 If MisstatementCount > 20 Then

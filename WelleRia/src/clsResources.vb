@@ -499,10 +499,9 @@ Friend Class clsResources
 
         On Error Resume Next
 
-        ' This returns early before looking up the active sheet. When sh and CurrentSheet are both
-        ' empty it also returns here, so a call with no argument does nothing until a sheet has
-        ' been set.
-        If sh = CurrentSheet Then Exit Sub
+        ' A named sheet that is already current returns before the active sheet is looked up; an
+        ' empty name is always looked up, also while no sheet has been set.
+        If sh <> "" And sh = CurrentSheet Then Exit Sub
 
         If sh = "" Then sh = xlActiveSheetName()
         If sh = CurrentSheet Then Exit Sub

@@ -70,9 +70,6 @@ Class clsWorkbookHistory
         Dim nHist As Integer = Items.Count
         On Error Resume Next
         If Err.Number Then Exit Sub
-        ' An empty list returns before the section is deleted, so the entries already in the
-        ' registry are left as they are.
-        If nHist = 0 Then Exit Sub
         On Error GoTo 0
         ' Only the first xlaMaxHistory entries are written, and these are the newest because Add
         ' inserts at the front. For example, 30 items with a max of 25 write Path1..Path25.

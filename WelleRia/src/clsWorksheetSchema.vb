@@ -1011,17 +1011,18 @@ IsCompatibleSheetError:
         If Not c3 = "" Then Keys.Add(ColumnNumber(c3), 1, "", "")
         Sort(Keys, False, Nothing, False)
     End Sub
-    Public Sub AddOriginalRowComment(Col As Integer, srcSheet As Excel.Worksheet)
+    Public Sub AddOriginalRowComment(Col As Integer, srcSheet As Excel.Worksheet, Optional dSheet As Excel.Worksheet = Nothing)
         Dim sTxt As String
+        If dSheet Is Nothing Then dSheet = Sheet
         sTxt = THISAPP & " " & aaMsg(2289, "OriginalRow", False) & vbLf
         sTxt = sTxt & "From " & srcSheet.Parent.name & "!" & srcSheet.name & vbLf
         sTxt = sTxt & aaMsg(2947, "Double-click a row number in this column to navigate to the row in the original worksheet", False) & vbLf
         sTxt = sTxt & "//"
 
-        xlAddComment(Sheet, xlMakeCellRange(1, Col), sTxt, True)
+        xlAddComment(dSheet, xlMakeCellRange(1, Col), sTxt, True)
         On Error Resume Next
-        Sheet.Range(xlMakeRange(2, Col, nRows, Col)).Font.Underline = XlUnderlineStyle.xlUnderlineStyleDouble
-        Sheet.Range(xlMakeRange(2, Col, nRows, Col)).Font.Color = 16711680
+        dSheet.Range(xlMakeRange(2, Col, nRows, Col)).Font.Underline = XlUnderlineStyle.xlUnderlineStyleDouble
+        dSheet.Range(xlMakeRange(2, Col, nRows, Col)).Font.Color = 16711680
         On Error GoTo 0
     End Sub
     ''' <summary>
@@ -1227,7 +1228,7 @@ skip:
             Next r
 
             dSheet.Range(xlMakeColumnRange(c + 1, 1, nRows)).Value = oa
-            AddOriginalRowComment(c + 1, Sheet)
+            AddOriginalRowComment(c + 1, Sheet, dSheet)
             sRange = xlMakeRange(1, 1, nRows, Keys.nKeys + Columns.nColumns + 1)
         Else
             sRange = xlMakeRange(1, 1, nRows, Keys.nKeys + Columns.nColumns)
@@ -1317,7 +1318,7 @@ SortToSheetEXError:
 
             dSheet.Range(xlMakeColumnRange(colCnt + 1, 1, nRows)).Value = v
             srange = xlMakeRange(1, 1, nRows, Keys.nKeys + Columns.nColumns + 1)
-            AddOriginalRowComment(colCnt + 1, Sheet)
+            AddOriginalRowComment(colCnt + 1, Sheet, dSheet)
         Else
             srange = xlMakeRange(1, 1, nRows, Keys.nKeys + Columns.nColumns)
         End If

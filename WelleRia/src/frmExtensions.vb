@@ -877,7 +877,7 @@ NoFileSelect:
         arg = "-o -p -r X " & src & " *.* " & dst & "\"
         ' The import waits for cabarc to finish, and a failed run raises an error so the caller
         ' reports no success.
-        Dim oProc As Process = Process.Start(New ProcessStartInfo(szCmd, arg) With {.WorkingDirectory = dst, .WindowStyle = ProcessWindowStyle.Hidden})
+        Dim oProc As Process = Process.Start(New ProcessStartInfo(szCmd, arg) With {.WorkingDirectory = dst.Trim(""""c), .WindowStyle = ProcessWindowStyle.Hidden})
         oProc.WaitForExit()
         If oProc.ExitCode <> 0 Then Throw New ApplicationException("cabarc.exe exit code " & oProc.ExitCode)
 

@@ -136,12 +136,10 @@ Public Class frmQBF
         If bTag Then
             chkAppendOutputToSheet.Visible = False
             chkAppendOutputToSheet.Enabled = False
-            chkHighlightRows.Checked = True
             Me.Text = aaMsg(2264, "Tag By Formula", False)
         Else
             chkAppendOutputToSheet.Visible = True
             chkAppendOutputToSheet.Enabled = True
-            chkCopyRows.Checked = True
             Me.Text = aaMsg(2265, "Query By Formula", False)
         End If
 

@@ -415,10 +415,12 @@ DoIt:
       cptRng = xlMakeRange(rg2.Row, rg2.Column, rg2.Row + (RowCount - 1) * (ColumnCount - 1), rg2.Column + 2)
       Try
         ' The source is cleared before writing so that a destination overlapping the selection
-        ' keeps the new values. The data survives only in v, and Clear also drops the formats.
+        ' keeps the new values. The data survives only in v, and Clear also drops the formats, so
+        ' the destination is looked up first: one past the sheet's edge fails before the clear.
+        Dim rgOut As Excel.Range = rg2.Worksheet.Range(cptRng)
         rg.Cells.Clear()
-        rg2.Worksheet.Range(cptRng).Value = cptVal
-        rg2.Worksheet.Range(cptRng).Select()
+        rgOut.Value = cptVal
+        rgOut.Select()
       Catch ex As Exception
         Call jwMsgBox(ex.Message, True)
       End Try
@@ -446,9 +448,10 @@ DoIt:
       cptRng = xlMakeRange(rg2.Row, rg2.Column, rg2.Row + ColumnCount - 1, rg2.Column + RowCount - 1)
 
       Try
+        Dim rgOut As Excel.Range = rg2.Worksheet.Range(cptRng)
         rg.Cells.Clear()
-        rg2.Worksheet.Range(cptRng).Value = cptVal
-        rg2.Worksheet.Range(cptRng).Select()
+        rgOut.Value = cptVal
+        rgOut.Select()
       Catch ex As Exception
         Call jwMsgBox(ex.Message, True)
       End Try
@@ -465,6 +468,8 @@ DoIt:
 
     If rc = 0 Then Exit Function
     Dim v As Object = Rng.Formula
+    ' A single cell's Formula is a string, not an array.
+    If Not IsArray(v) Then Return Left(v, 1) = "="
     Dim r As Integer
     For r = 1 To rc
       ' Only the first column of the range is checked.

@@ -127,7 +127,6 @@ Module modExcelWorkbookIndex
           Dim sKnownObjectName As String = ""
           On Error Resume Next ' not all unknown objects support the Name method
           sKnownObjectName = AddinModule.ExcelApp.ActiveWorkbook.Sheets(i).name
-          On Error GoTo 0
           Items(nr, 1) = sKnownObjectName
           Items(nr, 2) = TypeName(AddinModule.ExcelApp.ActiveWorkbook.Sheets(i))
           sPrevName = sKnownObjectName

@@ -4,7 +4,7 @@ Module modMatch
     '   s1, s2      strings to compare
     '   Direction   1 = Strings start at left, 0 = Strings end at right
 
-    Public Function matchJW(ByVal s1 As String, ByVal s2 As String, ByVal Direction As Integer) As Integer
+    Public Function matchJW(ByVal s1 As String, ByVal s2 As String, ByVal Direction As Integer) As Double
         ' Here we purify our input strings by HAVING ONLY CAPITALS AND NUMBERS
         s1 = matchCleanString(s1)
         s2 = matchCleanString(s2)
@@ -47,7 +47,7 @@ Module modMatch
                 Count = Count + 1
             End If
         Next i
-        matchJW = CInt(Count / LSmaller)
+        matchJW = Count / LSmaller
     End Function
 
     ''' <summary>

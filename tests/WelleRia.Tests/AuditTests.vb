@@ -224,9 +224,13 @@ Public Class AuditTests
         Assert.Equal(3000.0, CDbl(out(2)(2)) - CDbl(out(1)(2)))
     End Sub
 
-    <Fact>
-    Public Sub MonetaryUnitSampleEvaluationGivesTheUpperLimit()
+    ''' <summary>A text audited value is no misstatement and leaves the figures as they are.</summary>
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub MonetaryUnitSampleEvaluationGivesTheUpperLimit(ByVal textAudited As Boolean)
         NewInvoiceBook()
+        If textAudited Then ExcelFixture.OnUi(Sub() ExcelFixture.Session.Xl.ActiveSheet.Range("C4").Value = "n/a")
         RunForm("Sampling", Sub(frm)
                                 frm.TabControl1.SelectTab(2)
                                 frm.cmbBVCol.Text = "BookValue"

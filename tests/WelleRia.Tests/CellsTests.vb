@@ -287,4 +287,15 @@ Public Class CellsTests
         Assert.True(hidden)
     End Sub
 
+    ''' <summary>A destination that the transposed cells don't fit into leaves the selection as it was.</summary>
+    <Fact>
+    Public Sub TransposeOverTheSheetsEdgeKeepsTheSelection()
+        Dim ws As Excel.Worksheet = ExcelFixture.NewBook({"A", "B"}, {1, 2}, {3, 4})
+        Using boxes As New TestSupport.MessageBoxAnswerer
+            RunJob("Sheet1!A1:B3", "modExcelRanges.xlTransposeCells", "XFD1", False)
+            Assert.Single(boxes.Texts)
+        End Using
+        Assert.Equal({"A,B", "1,2", "3,4"}, ExcelFixture.Lines(ws))
+    End Sub
+
 End Class

@@ -345,4 +345,37 @@ Public Class SheetsTests
         Assert.Equal({"Name,Site", "a,home", "b,shop"}, Lines("Sheet1"))
     End Sub
 
+    ''' <summary>
+    ''' Sorted to a new sheet with the original row numbers, the new sheet's OriginalRow column gets
+    ''' the navigation comment and the source sheet is left as it was.
+    ''' </summary>
+    <Fact>
+    Public Sub SortToSheetMarksTheOriginalRowColumnOfTheNewSheet()
+        Dim ws As Excel.Worksheet = ExcelFixture.NewBook({"Name", "Amount"}, {"b", 2}, {"a", 1})
+        Dim addin As Assembly = GetType(WelleRia.AddinModule).Assembly
+        For Each routine As String In {"SortToSheet", "SortToSheetEX"}
+            Dim dest As Excel.Worksheet = Nothing
+            ExcelFixture.OnUi(Sub()
+                                  ws.Activate()
+                                  Dim schema As Object = Activator.CreateInstance(addin.GetType("WelleRia.clsWorksheetSchema"))
+                                  schema.Init()
+                                  Dim keys As Object = Activator.CreateInstance(addin.GetType("WelleRia.clsSortColumns"))
+                                  keys.Add(1)
+                                  Dim cols As Object = Activator.CreateInstance(addin.GetType("WelleRia.clsColumns"))
+                                  cols.Add(2)
+                                  CallByName(schema, routine, CallType.Method, Nothing, keys, cols, True)
+                                  dest = ExcelFixture.Session.Xl.ActiveSheet
+                                  Assert.NotNull(dest.Range("C1").Comment)
+                                  Assert.Null(ws.Range("C1").Comment)
+                              End Sub)
+            Assert.Equal({"Name,Amount,OriginalRow", "a,1,3", "b,2,2"}, ExcelFixture.Lines(dest))
+        Next
+        Assert.Equal({"Name,Amount", "b,2", "a,1"}, ExcelFixture.Lines(ws))
+        ' A one-cell column, as a sheet of only a header gives, is read as well.
+        ExcelFixture.OnUi(Sub()
+                              ws.Range("C1").Formula = "=1+1"
+                              Assert.True(addin.GetType("WelleRia.modExcelRanges").GetMethod("xlAreFormulas").Invoke(Nothing, {ws.Range("C1")}))
+                          End Sub)
+    End Sub
+
 End Class

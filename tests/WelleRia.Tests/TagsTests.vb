@@ -232,12 +232,18 @@ Public Class TagsTests
     <Fact>
     Public Sub TagRowsByFormulaTagsTheRowsItHolds()
         Dim ws As Excel.Worksheet = FiveRows()
-        ExcelFixture.OnUi(Sub()
-                              Dim f As Form = ExcelFixture.Vba().FormLoad("QBFTag")
-                              ExcelFixture.Find(Of Control)(f, "txtCriteria").Text = "Amount < 3"
-                              ExcelFixture.Vba().FormExecute()
-                          End Sub)
+        ' Then, with only Copy Rows chosen, the rows are copied and no tag changes.
+        For Each copy As Boolean In {False, True}
+            ExcelFixture.OnUi(Sub()
+                                  Dim f As Form = ExcelFixture.Vba().FormLoad("QBFTag")
+                                  ExcelFixture.Find(Of Control)(f, "txtCriteria").Text = If(copy, "Amount > 3", "Amount < 3")
+                                  ExcelFixture.Find(Of CheckBox)(f, "chkHighlightRows").Checked = Not copy
+                                  ExcelFixture.Find(Of CheckBox)(f, "chkCopyRows").Checked = copy
+                                  ExcelFixture.Vba().FormExecute()
+                              End Sub)
+        Next
         Assert.Equal("ab", Tagged(ws))
+        Assert.Equal({"d", "e"}, ExcelFixture.SheetRows("Query From Sheet1").Skip(1).Select(Function(r) r(0)))
     End Sub
 
     <Fact>
@@ -309,6 +315,28 @@ Public Class TagsTests
         Dim at As String = ""
         ExcelFixture.OnUi(Sub() at = ExcelFixture.Session.Xl.ActiveSheet.Name & "!" & ExcelFixture.Session.Xl.ActiveCell.Address)
         Assert.Equal("Sheet1!$A$6", at)
+    End Sub
+
+    ''' <summary>The same-beginning match wants every character of the shorter key to agree.</summary>
+    <Fact>
+    Public Sub TagRowsByMatchWithTheSameBeginningLeavesAPartlyEqualKey()
+        Dim ws As Excel.Worksheet = ExcelFixture.NewBook({"Name"}, {"smith"}, {"smits"}, {"jones"})
+        Dim s2 As Excel.Worksheet = AddSheet2(ws)
+        ExcelFixture.OnUi(Sub()
+                              s2.Range("A1:A2").Value = New Object(,) {{"Key"}, {"smith"}}
+                              ws.Activate()
+                          End Sub)
+        PickSheet2()
+        ExcelFixture.OnUi(Sub()
+                              Dim vba As Object = ExcelFixture.Vba()
+                              Dim f As Form = vba.FormLoad("MatchTag")
+                              vba.SelectListItem("lstSheet1Columns", "Name")
+                              vba.SelectListItem("lstSheet2Columns", "Key")
+                              vba.AddColumn()
+                              ExcelFixture.Find(Of RadioButton)(f, "optJW").Checked = True
+                              vba.FormExecute()
+                          End Sub)
+        Assert.Equal("smith", Tagged(ws))
     End Sub
 
 End Class

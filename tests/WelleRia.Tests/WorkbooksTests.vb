@@ -378,4 +378,32 @@ Public Class WorkbooksTests
         AppDomain.CurrentDomain.SetData("Released", CStr(globals.GetField("oResources").GetValue(Nothing) Is Nothing))
     End Sub
 
+    ''' <summary>Once every book of the history is gone, the emptied list is what the next start loads.</summary>
+    <Fact>
+    Public Sub WorkbookHistoryOfOnlyMissingBooksStaysEmptyAfterSaving()
+        Dim addin As Reflection.Assembly = GetType(WelleRia.AddinModule).Assembly
+        Dim section As String = addin.GetType("WelleRia.modGlobals").GetField("AppHKCU").GetValue(Nothing) & "\WorkbookHistory"
+        TestSupport.Programs.SetValues(section, "n", "1", "Path1", IO.Path.Combine(NewFolder(), "gone.xlsx"))
+        Dim history As Type = addin.GetType("WelleRia.clsWorkbookHistory")
+        Dim loaded As Object = Activator.CreateInstance(history)
+        Assert.Equal(1, loaded.Count())
+        loaded.CleanUp()
+        loaded.SaveItems()
+        Assert.Equal(0, CObj(Activator.CreateInstance(history)).Count())
+    End Sub
+
+    ''' <summary>A command's call without a sheet name records the active sheet, also while none is recorded.</summary>
+    <Fact>
+    Public Sub SettingTheCurrentSheetWithoutANameTakesTheActiveSheet()
+        ExcelFixture.NewBook({"a"})
+        Dim current As String = Nothing
+        ExcelFixture.OnUi(Sub()
+                              Dim resources As Object = GetType(WelleRia.AddinModule).Assembly.GetType("WelleRia.modGlobals").GetField("oResources").GetValue(Nothing)
+                              resources.CurrentSheet = ""
+                              resources.SetCurrentSheet("")
+                              current = resources.CurrentSheet
+                          End Sub)
+        Assert.EndsWith("!Sheet1", current)
+    End Sub
+
 End Class
